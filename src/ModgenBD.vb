@@ -73,7 +73,7 @@ Public Module ModgenBD
 	''' parentheses. Examples: Str_Egale with "l'eau" gives " = 'l''eau'", and Like_NonePour with
 	''' "ab" gives " Like 'ab%'". An unmatched value returns Nothing.
 	''' </summary>
-	Public Function EnumSigneToString(ByVal pEnumSigne As nsStructure.EnumSigne, ByVal pChaine As String) As String
+	Public Function EnumSigneToString(ByVal pEnumSigne As EnumSigne, ByVal pChaine As String) As String
 		Select Case pEnumSigne
 			Case EnumSigne.Dif
 				EnumSigneToString = " <> " & pChaine
@@ -126,7 +126,7 @@ Public Module ModgenBD
 	''' choices keep the same Like form for every type. A type not listed leaves the result at the
 	''' zero value of EnumSigne.
 	''' </summary>
-	Public Function EnumSigne2ToSigne(ByVal pEnumSigne2 As EnumSigne2, ByVal pTypeChamps As EnumTypeDonnerSQL) As nsStructure.EnumSigne
+	Public Function EnumSigne2ToSigne(ByVal pEnumSigne2 As EnumSigne2, ByVal pTypeChamps As EnumTypeDonnerSQL) As EnumSigne
 		Select Case pEnumSigne2
 			Case EnumSigne2.Dif
 				Select Case pTypeChamps
@@ -226,7 +226,7 @@ Public Module ModgenBD
 	''' gives Str_Egale, and Str_Egale with Numeric_Point gives Egale. Date_Diese, Like and In_ keep
 	''' the input value, which is assigned first.
 	''' </summary>
-	Public Function EnumSigneToSigne(ByVal pEnumSigne As nsStructure.EnumSigne, ByVal pTypeChamps As EnumTypeDonnerSQL) As nsStructure.EnumSigne
+	Public Function EnumSigneToSigne(ByVal pEnumSigne As EnumSigne, ByVal pTypeChamps As EnumTypeDonnerSQL) As EnumSigne
 		EnumSigneToSigne = pEnumSigne
 		Select Case pEnumSigne
 			Case EnumSigne.Dif

@@ -81,7 +81,7 @@ Namespace nsClass
                                                           Optional ByVal pChoix9 As eTBL_PK = eTBL_PK.Aucun, _
                                                           Optional ByVal pChoix10 As eTBL_PK = eTBL_PK.Aucun)
 
-            Dim mIndex As Long
+            Dim mIndex As Integer
             Dim mIndexCol As Long
 
             Dim mCol As New Collection

@@ -14,7 +14,7 @@ Namespace nsClass
 
         Public Function zLoad(ByVal pSql As String)
             zClose()
-            zEnr = Enregistrement(pSql)
+            zEnr = ModgenBD.clBaseDonne.Enregistrement(pSql)
         End Function
 
         Public ReadOnly Property ID() As String

@@ -33,7 +33,7 @@ Public Class zCl_TBL_FK_Chp
 	Public ReadOnly Property ID_PK(ByVal pRecharge As Byte) As TBL_PK_Ligne
 		Get
 			If mvarID_PK_Surcharge Is Nothing Then mvarID_PK_Surcharge = New TBL_PK_Ligne()
-			mvarID_PK_Surcharge.zLoad(ID_PK)
+			mvarID_PK_Surcharge.zLoad(Me.ID_PK)
 			Return mvarID_PK_Surcharge
 		End Get
 	End Property

@@ -23,7 +23,7 @@ Public Class zzCl_TBL_PK_PWhere
 
         Sql = Sql & Replace(Space(ParentheseDF), " ", ")") & Replace(Space(ParentheseDO), " ", "(")
 
-        Dim lInfoChamps As nsStructure.nsClass.zzCl_InfoChamps
+        Dim lInfoChamps As nsStructure.ModStructure.Struct_InfoChamps
         Dim lChampsBd As Object
         lChampsBd = ModFunction.TBL_PK.EnumToString(Champs)
         lInfoChamps = nsStructure.ModStructure.InfoChamps("TBL_PK", CStr(lChampsBd))

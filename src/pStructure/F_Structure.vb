@@ -72,27 +72,27 @@ Partial Public Class F_Structure
         Dim lValueCode As nsBDStructure.nsStructure.EnumStructureModification
 
         If CheckBox_Colonnes_ColumnAdd.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Column_Ajout
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.ColumnAdd
         If CheckBox_Colonnes_ColumnDelete.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Column_Suppression
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.ColumnDelete
 
         If CheckBox_Colonnes_UpdateLen.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Colonne_AjusteLongueur
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.ColumnModifiedLen
         If CheckBox_Colonnes_UpdateType.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Colonne_AjusteType
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.ColumnModifiedType
 
 
         If CheckBox_Table_TableAdd.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Table_Ajout
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.TableAdd
         If CheckBox_Table_TableDrop.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.Table_Suppression
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.TableDelete
 
         If CheckBox_FK_FKAdd.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.FK_Ajout
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.FK_Add
 
 
         If CheckBox_FK_FKDelete.Checked Then _
-            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.FK_suppression
+            lValueCode += nsBDStructure.nsStructure.EnumStructureModification.FK_Delete
 
         ' lColModification holds what the last search found. This button is only reachable after a
         ' search, because the group is disabled until then.
