@@ -192,7 +192,14 @@ Namespace Global.System.Data.OleDb
                 Next
                 Dim lTable As New DataTable()
                 Using lReader As DbDataReader = lCmd.ExecuteReader()
-                    lTable.Load(lReader)
+                    For i As Integer = 0 To lReader.FieldCount - 1
+                        lTable.Columns.Add(lReader.GetName(i), GetType(Object))
+                    Next
+                    While lReader.Read()
+                        Dim lValues(lReader.FieldCount - 1) As Object
+                        lReader.GetValues(lValues)
+                        lTable.Rows.Add(lValues)
+                    End While
                 End Using
                 Return lTable
             End Using
