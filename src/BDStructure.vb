@@ -182,7 +182,7 @@ Namespace nsStructure
         PK_ModifiedName = 1024
         FK_ModifiedName = 2048
         PK_Add = 4096
-        PK_Delete = 8196
+        PK_Delete = 8192
         FK_Add = 16384
         FK_Delete = 32768
         IndexAdd = 65536

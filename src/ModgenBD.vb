@@ -160,7 +160,7 @@ Public Module ModgenBD
 					Case EnumTypeDonnerSQL.Chaine_Cote
 						EnumSigne2ToSigne = EnumSigne.Str_InfEgale
 					Case EnumTypeDonnerSQL.Date_Diese
-						EnumSigne2ToSigne = EnumSigne.Str_InfEgale
+						EnumSigne2ToSigne = EnumSigne.InfEgale
 					Case EnumTypeDonnerSQL.Numeric_Point, EnumTypeDonnerSQL.Numeric_SansPoint
 						EnumSigne2ToSigne = EnumSigne.InfEgale
 				End Select

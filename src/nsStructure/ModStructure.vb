@@ -1466,6 +1466,7 @@ Namespace nsStructure
                             lStru.PK_Column = lStruFK.PK_COLUMN_NAME
                             lStru.FK_Table = lStruFK.FK_TABLE_NAME
                             lStru.FK_Column = lStruFK.FK_COLUMN_NAME
+                            lStru.FK_NAME = lStruFK.FK_NAME
                             lColModification.Add(lStru)
                         Else
                             lDocInft = InfoChamps(lStruFK.FK_TABLE_NAME, lStruFK.FK_COLUMN_NAME)
@@ -1479,6 +1480,7 @@ Namespace nsStructure
                                 lStru.PK_Column = lStruFK.PK_COLUMN_NAME
                                 lStru.FK_Table = lStruFK.FK_TABLE_NAME
                                 lStru.FK_Column = lStruFK.FK_COLUMN_NAME
+                                lStru.FK_NAME = lStruFK.FK_NAME
 
                                 lColModification.Add(lStru)
                             End If
@@ -1639,6 +1641,7 @@ Namespace nsStructure
                     lStru.Index_Name = lInde.INDEX_NAME
                     lStru.Index_PRIMARY_KEY = lInde.PRIMARY_KEY
                     lStru.Index_AUTO_UPDATE = lInde.AUTO_UPDATE
+                    lStru.Index_UNIQUE = lInde.UNIQUE
                     lColModification.Add(lStru)
                 Next
 
@@ -1657,6 +1660,7 @@ Namespace nsStructure
                     lStru.Index_Name = lInde.INDEX_NAME
                     lStru.Index_PRIMARY_KEY = lInde.PRIMARY_KEY
                     lStru.Index_AUTO_UPDATE = lInde.AUTO_UPDATE
+                    lStru.Index_UNIQUE = lInde.UNIQUE
                     lColModification.Add(lStru)
                 Next
 
