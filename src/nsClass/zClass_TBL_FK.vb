@@ -196,6 +196,7 @@ Public Class zClass_TBL_FK
         clBaseDonne.Execute(PAjout)
 
         If clOptions.MAJ_DernierAjouter Then
+            DernierAjouter.zLoad(pID)
         End If
 
     End Function
@@ -213,6 +214,7 @@ Public Class zClass_TBL_FK
         clBaseDonne.Execute("Update [TBL_FK] set  [ID_PK] = " & nsBDStructure.nsFunction.ModFonction.RPoint(pID_PK, False) & ",[Libelle] = '" & nsBDStructure.nsFunction.ModFonction.RCote(pLibelle) & "',[Description] = '" & nsBDStructure.nsFunction.ModFonction.RCote(pDescription) & "' Where [ID] = " & nsBDStructure.nsFunction.ModFonction.RPoint(pID, False) & "")
 
         If clOptions.MAJ_DernierModifier Then
+            DernierModifier.zLoad(pID)
         End If
 
     End Function
@@ -291,16 +293,17 @@ Public Class zClass_TBL_FK
     'Affiche les colonnes TBL_FK dans une combobox
     Public Function Affiche(ByRef pCombo As ComboBox)
         Dim PSelect As String
-        PSelect = clSelect.Sql(True)
-
-        If clWhere.Activer = True And clWhere.Count > 0 Then
-            PSelect = PSelect & " " & clWhere.Sql
-        End If
-        If clOrderBy.Activer = True And clOrderBy.Count > 0 Then
-            PSelect = PSelect & "  " & clOrderBy.Sql
-        End If
 
         If clSelect.Count > 0 Then
+            PSelect = clSelect.Sql(True)
+
+            If clWhere.Activer = True And clWhere.Count > 0 Then
+                PSelect = PSelect & " " & clWhere.Sql
+            End If
+            If clOrderBy.Activer = True And clOrderBy.Count > 0 Then
+                PSelect = PSelect & "  " & clOrderBy.Sql
+            End If
+
             clBaseDonne.Affiche(PSelect, pCombo)
         End If
     End Function
@@ -353,16 +356,17 @@ Public Class zClass_TBL_FK
     'Affiche les colonnes TBL_FK dans la listbox
     Public Function Affiche(ByRef pList As ListBox)
         Dim PSelect As String
-        PSelect = clSelect.Sql(True)
-
-        If clWhere.Activer = True And clWhere.Count > 0 Then
-            PSelect = PSelect & " " & clWhere.Sql
-        End If
-        If clOrderBy.Activer = True And clOrderBy.Count > 0 Then
-            PSelect = PSelect & "  " & clOrderBy.Sql
-        End If
 
         If clSelect.Count > 0 Then
+            PSelect = clSelect.Sql(True)
+
+            If clWhere.Activer = True And clWhere.Count > 0 Then
+                PSelect = PSelect & " " & clWhere.Sql
+            End If
+            If clOrderBy.Activer = True And clOrderBy.Count > 0 Then
+                PSelect = PSelect & "  " & clOrderBy.Sql
+            End If
+
             clBaseDonne.Affiche(PSelect, pList)
         End If
     End Function

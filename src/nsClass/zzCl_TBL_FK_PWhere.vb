@@ -27,7 +27,7 @@ Namespace nsClass
 
             Dim mChamps
 
-            mChamps = EnumToString(Champs)
+            mChamps = TBL_FK.EnumToString(Champs)
             Dim pTypeDonnerSQL As ModgenBD.EnumTypeDonnerSQL = nsStructure.ModStructure.InfoChamps("TBL_FK", mChamps).TypeDonnerSQL
             Select Case pTypeDonnerSQL
                 Case ModgenBD.EnumTypeDonnerSQL.Chaine_Cote

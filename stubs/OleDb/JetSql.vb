@@ -1,6 +1,6 @@
 ' Stand-in for the Jet OLE DB provider (System.Data.OleDb), which does not run under Mono.
 ' It keeps the Access database in a SQLite file: this part translates the Jet SQL that SQLite
-' lacks (date literals, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP INDEX ... ON) and rebuilds a
+' lacks (date literals, & concatenation, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP INDEX ... ON) and rebuilds a
 ' table the way SQLite documents it for the changes its ALTER TABLE cannot make.
 Imports System.Collections.Generic
 Imports System.Data.Common
@@ -21,7 +21,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' Date literals #MM/dd/yyyy[ HH:mm:ss]# outside quoted text become 'yyyy-MM-dd HH:mm:ss',
-        ''' and DROP INDEX i ON t becomes DROP INDEX i.
+        ''' the concatenation &amp; becomes ||, and DROP INDEX i ON t becomes DROP INDEX i.
         ''' </summary>
         Public Function Translate(ByVal pSql As String) As String
             Dim lOut As New StringBuilder()
@@ -43,7 +43,10 @@ Namespace Global.System.Data.OleDb
                     End If
                     lClose = -1
                 End If
-                If lClose < 0 Then
+                If c = "&"c Then
+                    lOut.Append("||")
+                    i += 1
+                ElseIf lClose < 0 Then
                     lOut.Append(c)
                     i += 1
                 Else

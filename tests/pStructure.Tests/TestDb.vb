@@ -33,6 +33,28 @@ Friend Module TestDb
         GetType(pStructure.F_Structure).GetMethod("B_MAJ_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pForm, {Nothing, EventArgs.Empty})
     End Sub
 
+    Private mReference As String
+
+    ''' <summary>
+    ''' A connected copy of a database holding the reference tables and relationship, built once
+    ''' by the structure update, with the TBL_PK rows 1 "Un" and 2 "Deux".
+    ''' </summary>
+    Function ConnectReference() As String
+        If mReference Is Nothing Then
+            mReference = Connect()
+            ModStructure.Verification()
+            ModStructure.Sql_UpdateDataBase(ModgenBD.EnumTypeBaseDonne.Const_TypeBaseDonne_Access, EnumStructureModification.TableAdd Or EnumStructureModification.FK_Add, True)
+            ModgenBD.clBaseDonne.Execute("Insert Into [TBL_PK]([ID],[Libelle],[Description]) Values (1,'Un','u')")
+            ModgenBD.clBaseDonne.Execute("Insert Into [TBL_PK]([ID],[Libelle],[Description]) Values (2,'Deux','d')")
+            ModgenBD.clBaseDonne.ConnectClose()
+        End If
+        Dim lFile As String = Connect()
+        ModgenBD.clBaseDonne.ConnectClose()
+        IO.File.Copy(mReference, lFile, True)
+        ModgenBD.clBaseDonne.ConnectRetry()
+        Return lFile
+    End Function
+
     ''' <summary>A connected database holding the reference tables and relationship.</summary>
     Function ConnectWithTables() As pStructure.F_Structure
         Connect()
