@@ -44,9 +44,9 @@ Public Class zClass_TBL_PK
     ''' </summary>
     Public Function EnumToNomAffiche(ByVal pEnum As eTBL_PK) As String
         Select Case pEnum
-            Case eTBL_PK.ID : If TBL_PK.Colonnes.ID.HeaderText = "" Then EnumToNomAffiche = "ID" Else : EnumToNomAffiche = TBL_PK.Colonnes.ID.HeaderText
-            Case eTBL_PK.Libelle : If TBL_PK.Colonnes.Libelle.HeaderText = "" Then EnumToNomAffiche = "Libelle" Else : EnumToNomAffiche = TBL_PK.Colonnes.Libelle.HeaderText
-            Case eTBL_PK.Description : If TBL_PK.Colonnes.Description.HeaderText = "" Then EnumToNomAffiche = "Description" Else : EnumToNomAffiche = TBL_PK.Colonnes.Description.HeaderText
+            Case eTBL_PK.ID : If TBL_PK.Colonnes.ID.HeaderText = "" Then EnumToNomAffiche = "ID" Else EnumToNomAffiche = TBL_PK.Colonnes.ID.HeaderText
+            Case eTBL_PK.Libelle : If TBL_PK.Colonnes.Libelle.HeaderText = "" Then EnumToNomAffiche = "Libelle" Else EnumToNomAffiche = TBL_PK.Colonnes.Libelle.HeaderText
+            Case eTBL_PK.Description : If TBL_PK.Colonnes.Description.HeaderText = "" Then EnumToNomAffiche = "Description" Else EnumToNomAffiche = TBL_PK.Colonnes.Description.HeaderText
         End Select
     End Function
 
@@ -183,6 +183,7 @@ Public Class zClass_TBL_PK
         clBaseDonne.Execute(sSQL)
 
         If clOptions.MAJ_DernierAjouter Then
+            DernierAjouter.zLoad(pID)
         End If
         Ajouter = vRetour
     End Function
@@ -197,6 +198,7 @@ Public Class zClass_TBL_PK
         clBaseDonne.Execute("Update [TBL_PK] set " & " [Libelle] = '" & RCote(pLibelle) & "',[Description] = '" & RCote(pDescription) & "' Where " & "[ID] = " & RPoint(CStr(pID)) & "")
 
         If clOptions.MAJ_DernierModifier Then
+            DernierModifier.zLoad(pID)
         End If
     End Function
 
@@ -265,15 +267,17 @@ Public Class zClass_TBL_PK
     Public Overloads Function Affiche(ByRef pCombo As ComboBox)
         Dim vSQL As String
 
-        vSQL = clSelect.Sql(True)
-
-        ' No keyword is added here, so clWhere.Sql() and clOrderBy.Sql() must supply their clauses
-        ' in full. Each is used only when it is active and not empty.
-        If clWhere.Activer = True And clWhere.Count() > 0 Then vSQL = vSQL & " " & clWhere.Sql()
-        If clOrderBy.Activer = True And clOrderBy.Count() > 0 Then vSQL = vSQL & "  " & clOrderBy.Sql()
-
         ' With no column in clSelect the query is not run and the combo keeps its items.
-        If clSelect.Count() > 0 Then clBaseDonne.Affiche(vSQL, pCombo)
+        If clSelect.Count() > 0 Then
+            vSQL = clSelect.Sql(True)
+
+            ' No keyword is added here, so clWhere.Sql() and clOrderBy.Sql() must supply their clauses
+            ' in full. Each is used only when it is active and not empty.
+            If clWhere.Activer = True And clWhere.Count() > 0 Then vSQL = vSQL & " " & clWhere.Sql()
+            If clOrderBy.Activer = True And clOrderBy.Count() > 0 Then vSQL = vSQL & "  " & clOrderBy.Sql()
+
+            clBaseDonne.Affiche(vSQL, pCombo)
+        End If
     End Function
     Public Overloads Function Affiche(ByRef pCombo As ComboBox, ByVal pChamps As eTBL_PK)
 
@@ -316,12 +320,14 @@ Public Class zClass_TBL_PK
     Public Overloads Function Affiche(ByRef pList As ListBox)
         Dim vSQL As String
 
-        vSQL = clSelect.Sql(True)
+        If clSelect.Count() > 0 Then
+            vSQL = clSelect.Sql(True)
 
-        If clWhere.Activer = True And clWhere.Count() > 0 Then vSQL = vSQL & " " & clWhere.Sql()
-        If clOrderBy.Activer = True And clOrderBy.Count() > 0 Then vSQL = vSQL & "  " & clOrderBy.Sql()
+            If clWhere.Activer = True And clWhere.Count() > 0 Then vSQL = vSQL & " " & clWhere.Sql()
+            If clOrderBy.Activer = True And clOrderBy.Count() > 0 Then vSQL = vSQL & "  " & clOrderBy.Sql()
 
-        If clSelect.Count() > 0 Then clBaseDonne.Affiche(vSQL, pList)
+            clBaseDonne.Affiche(vSQL, pList)
+        End If
     End Function
 
     'Affiche ListView
