@@ -110,7 +110,7 @@ Namespace nsClass
 
             If lColumns.Count > 0 Then
                 For XX = 1 To lColumns.Count
-                    pListView.Columns.Add(Tables.ModFunction.TBL_TypeDonner.EnumToString(lColumns.Item(XX)), "100", HorizontalAlignment.Left)
+                    pListView.Columns.Add(Tables.ModFunction.TBL_TypeDonner.EnumToString(lColumns.Item(XX)), 100, HorizontalAlignment.Left)
                 Next
             End If
 

@@ -41,7 +41,7 @@ Public Class zzCl_TBL_TypeDonner_PWhere
             ' EnumSigneToString.
             Sql += mPChamps & EnumSigneToString(Signe, "" & nsFunction.RCote(Valeur) & "")
         Case EnumTypeDonnerSQL.Date_Diese
-            Sql += mPChamps & EnumSigneToString(Signe, "" & nsFunction.DateA(Valeur) & "")
+            Sql += mPChamps & EnumSigneToString(Signe, "#" & nsFunction.DateA(Valeur) & "#")
         Case EnumTypeDonnerSQL.Numeric_Point, EnumTypeDonnerSQL.Numeric_SansPoint
             Sql += mPChamps & EnumSigneToString(Signe, "" & nsFunction.RPoint(Valeur, False) & "")
         End Select

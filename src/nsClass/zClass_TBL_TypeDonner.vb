@@ -229,6 +229,7 @@ Namespace nsClass
 
             clBaseDonne.Execute(strSql)
             If Me.clOptions.MAJ_DernierAjouter Then
+                DernierAjouter.zLoad(pID)
             End If
         End Function
 #End Region
@@ -248,6 +249,7 @@ Namespace nsClass
             clBaseDonne.Execute("Update [TBL_TypeDonner] set  [Nom] = '" & RCote(pNom) & "',[Prenom] = '" & RCote(pPrenom) & "',[Ages] = " & RPoint(pAges, False) & ",[DateNaissance] = #" & DateA(pDateNaissance) & "#,[ChampsLongeur50] = '" & RCote(pChampsLongeur50) & "',[ChampsReelDouble] = " & RPoint(pChampsReelDouble, False) & ",[ChampsMemo] = '" & RCote(pChampsMemo) & "',[ChampsOctet] = " & RPoint(pChampsOctet, False) & " Where [ID] = '" & RCote(pID) & "'")
 
             If Me.clOptions.MAJ_DernierModifier Then
+                DernierModifier.zLoad(pID)
             End If
 
         End Function
@@ -304,9 +306,9 @@ Namespace nsClass
 
             If Not pDateNaissance Is Nothing Then
                 If vFirst Then
-                    strSql = "[DateNaissance] = " & pDateNaissance & ""
+                    strSql = "[DateNaissance] = #" & DateA(pDateNaissance) & "#"
                 Else
-                    strSql &= " and [DateNaissance] = " & pDateNaissance & ""
+                    strSql &= " and [DateNaissance] = #" & DateA(pDateNaissance) & "#"
                 End If
 
                 vFirst = False
@@ -324,9 +326,9 @@ Namespace nsClass
 
             If Not pChampsReelDouble Is Nothing Then
                 If vFirst Then
-                    strSql = "[ChampsReelDouble] = " & pChampsReelDouble & ""
+                    strSql = "[ChampsReelDouble] = " & RPoint(pChampsReelDouble, False) & ""
                 Else
-                    strSql &= " and [ChampsReelDouble] = " & pChampsReelDouble & ""
+                    strSql &= " and [ChampsReelDouble] = " & RPoint(pChampsReelDouble, False) & ""
                 End If
 
                 vFirst = False
@@ -385,11 +387,13 @@ Namespace nsClass
         Public Function Affiche(ByRef pCombo As System.Windows.Forms.ComboBox)
             Dim strSql As String
 
-            strSql = clSelect.Sql(True)
-            If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
-            If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
+            If clSelect.count > 0 Then
+                strSql = clSelect.Sql(True)
+                If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
+                If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
 
-            If clSelect.count > 0 Then clBaseDonne.Affiche(strSql, pCombo)
+                clBaseDonne.Affiche(strSql, pCombo)
+            End If
         End Function
 
         Public Function Affiche(ByRef pCombo As System.Windows.Forms.ComboBox, ByVal pChamps As eTBL_TypeDonner)
@@ -435,11 +439,13 @@ Namespace nsClass
         ''' <remarks>Utilise clWhere pour les filtres, clSelect pour le select et clOrderBy pour l'order by</remarks>
         Public Function Affiche(ByRef pList As System.Windows.Forms.ListBox)
             Dim strSql As String
-            strSql = clSelect.Sql(True)
-            If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
-            If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
+            If clSelect.count > 0 Then
+                strSql = clSelect.Sql(True)
+                If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
+                If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
 
-            If clSelect.count > 0 Then clBaseDonne.Affiche(strSql, pList)
+                clBaseDonne.Affiche(strSql, pList)
+            End If
         End Function
 #End Region
 

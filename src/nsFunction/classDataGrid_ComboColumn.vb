@@ -43,7 +43,7 @@ Public Class classDataGrid_ComboColumn
         CurrencyManager, ByVal rowNum As Integer) As Boolean
         ' Valider l'événement ne sélectionne pas
         lCombo.Bounds = Rectangle.Empty
-        AddHandler lCombo.SelectedIndexChanged, AddressOf _
+        RemoveHandler lCombo.SelectedIndexChanged, AddressOf _
             SelectedIndexChanged
         ' Nothing is written unless a selection change occurred since Edit.
         If (Not isEditing) Then Return True

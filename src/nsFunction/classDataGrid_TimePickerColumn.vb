@@ -26,7 +26,7 @@ Public Class classDataGrid_TimePickerColumn
         CurrencyManager, ByVal rowNum As Integer) As Boolean
         ' Valider l'événement ne sélectionne pas
         timePicker.Bounds = Rectangle.Empty
-        AddHandler timePicker.ValueChanged, AddressOf _
+        RemoveHandler timePicker.ValueChanged, AddressOf _
             TimePickerValueChanged
         ' The grid is written only if the picker value changed since Edit.
         If (Not isEditing) Then Return True
