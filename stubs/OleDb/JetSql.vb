@@ -1,7 +1,7 @@
 ' Stand-in for the Jet OLE DB provider (System.Data.OleDb), which does not run under Mono.
 ' It keeps the Access database in a SQLite file: this part translates the Jet SQL that SQLite
-' lacks (date literals, & concatenation, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP INDEX ... ON) and rebuilds a
-' table the way SQLite documents it for the changes its ALTER TABLE cannot make.
+' lacks (date literals, & concatenation, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP INDEX ... ON)
+' and rebuilds a table the way SQLite documents it for the changes its ALTER TABLE cannot make.
 Imports System.Collections.Generic
 Imports System.Data.Common
 Imports System.Globalization

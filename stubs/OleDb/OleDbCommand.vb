@@ -114,7 +114,8 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides Function ExecuteNonQuery() As Integer
             Using lCmd As DbCommand = InnerCommand()
-                ' Reading sqlite_master reloads a schema that another process changed, as Jet sees the file as it is.
+                ' Reading sqlite_master reloads a schema that another process changed, so the
+                ' statement sees the file as it is, as Jet does.
                 If mConnection.IsJet Then JetSql.Query(mConnection.Inner, "SELECT count(*) FROM sqlite_master")
                 If mConnection.IsJet AndAlso JetSql.RunAlter(mConnection.Inner, lCmd.CommandText) Then Return 0
                 Return lCmd.ExecuteNonQuery()
