@@ -209,7 +209,6 @@ Namespace nsClass
                 lAdapter.UpdateCommand = mCmdBuilder.GetUpdateCommand
                 If pUpdateCmdOptimise Then
                     lAdapter.UpdateCommand.CommandText = nsBDStructure.nsFunction.ModFonction.GENCODE_CommandSQL_UpdateCommande(lDataSet, ModgenBD.TypeBase)
-                    nsBDStructure.nsFunction.ModFonction.GENCODE_CommandSQL_UpdateParametres(lAdapter.UpdateCommand, lDataSet)
                 End If
             End If
             If pInsertCmd Then lAdapter.InsertCommand = mCmdBuilder.GetInsertCommand

@@ -208,7 +208,6 @@ Public Class TBL_FK_DataSet
             Me.lAdapter.UpdateCommand = lMyCmdBuilder.GetUpdateCommand
             If pUpdateCmdOptimise = True Then
                 Me.lAdapter.UpdateCommand.CommandText = ModFonction.GENCODE_CommandSQL_UpdateCommande(Me.lDataSet, ModgenBD.TypeBase)
-                nsBDStructure.nsFunction.ModFonction.GENCODE_CommandSQL_UpdateParametres(lAdapter.UpdateCommand, lDataSet)
             End If
         End If
 

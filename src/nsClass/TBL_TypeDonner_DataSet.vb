@@ -206,7 +206,6 @@ Namespace nsClass
                     ' Only the text is replaced and the parameters built for the generated command
                     ' stay in place, so the new SQL must use them in the same order.
                     lAdapter.UpdateCommand.CommandText = GENCODE_CommandSQL_UpdateCommande(Me.lDataSet, ModgenBD.TypeBase)
-                    nsBDStructure.nsFunction.ModFonction.GENCODE_CommandSQL_UpdateParametres(lAdapter.UpdateCommand, lDataSet)
                 End If
             End If
 

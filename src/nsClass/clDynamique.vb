@@ -37,9 +37,9 @@ Public Class zzCl_TBL_TypeDonner_PWhere
         mType = nsStructure.InfoChamps("TBL_TypeDonner", mPChamps).TypeDonnerSQL
         Select Case mType
         Case EnumTypeDonnerSQL.Chaine_Cote
-            ' The "" & ... & "" wrapping makes the helper's result a String before it is handed to
-            ' EnumSigneToString.
-            Sql += mPChamps & EnumSigneToString(Signe, "" & nsFunction.RCote(Valeur) & "")
+            ' The "" & ... & "" wrapping makes Valeur a String before it is handed to
+            ' EnumSigneToString, which doubles its quotes.
+            Sql += mPChamps & EnumSigneToString(Signe, "" & Valeur & "")
         Case EnumTypeDonnerSQL.Date_Diese
             Sql += mPChamps & EnumSigneToString(Signe, "#" & nsFunction.DateA(Valeur) & "#")
         Case EnumTypeDonnerSQL.Numeric_Point, EnumTypeDonnerSQL.Numeric_SansPoint

@@ -771,6 +771,7 @@ Public Class zClass_TBL_FK
                 End Select
             Next lC
 
+            lTableStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
             pDataGrid.TableStyles.Clear()
             pDataGrid.TableStyles.Add(lTableStyle)
             lTableStyle.Dispose()

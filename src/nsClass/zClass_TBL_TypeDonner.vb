@@ -989,6 +989,7 @@ Namespace nsClass
 
                     End Select
                 Next i
+                MyDataGrid_TableStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
                 pDataGrid.TableStyles.Clear()
                 pDataGrid.TableStyles.Add(MyDataGrid_TableStyle)
                 MyDataGrid_TableStyle.Dispose()

@@ -31,7 +31,7 @@ Namespace nsClass
             Dim pTypeDonnerSQL As ModgenBD.EnumTypeDonnerSQL = nsStructure.ModStructure.InfoChamps("TBL_FK", mChamps).TypeDonnerSQL
             Select Case pTypeDonnerSQL
                 Case ModgenBD.EnumTypeDonnerSQL.Chaine_Cote
-                    Sql = Sql & mChamps & ModgenBD.EnumSigneToString(Signe, "" & RCote(Valeur) & "")
+                    Sql = Sql & mChamps & ModgenBD.EnumSigneToString(Signe, "" & Valeur & "")
                 Case ModgenBD.EnumTypeDonnerSQL.Date_Diese
                     Sql = Sql & mChamps & ModgenBD.EnumSigneToString(Signe, "" & DateA(Valeur) & "")
                 Case ModgenBD.EnumTypeDonnerSQL.Numeric_Point, ModgenBD.EnumTypeDonnerSQL.Numeric_SansPoint

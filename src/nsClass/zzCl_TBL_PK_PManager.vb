@@ -31,7 +31,7 @@ Public Class zzCl_TBL_PK_PWhere
 
         Select Case lInfoChamps.TypeDonnerSQL
             Case ModgenBD.EnumTypeDonnerSQL.Chaine_Cote
-                Sql = Sql + (lChampsBd & ModgenBD.EnumSigneToString(Signe, "" & RCote(Valeur) & ""))
+                Sql = Sql + (lChampsBd & ModgenBD.EnumSigneToString(Signe, "" & Valeur & ""))
             Case ModgenBD.EnumTypeDonnerSQL.Date_Diese
                 Sql = Sql + (lChampsBd & ModgenBD.EnumSigneToString(Signe, "" & DateA(Valeur) & ""))
             Case ModgenBD.EnumTypeDonnerSQL.Numeric_Point, ModgenBD.EnumTypeDonnerSQL.Numeric_SansPoint

@@ -303,25 +303,6 @@ zLbLzNz:
             Return GENCODE_CommandSQL_UpdateCommande(pDataSet.Tables(0), pTypeBase)
         End Function
         ''' <summary>
-        ''' Gives pCommand the parameters of GENCODE_CommandSQL_UpdateCommande's text for the first
-        ''' table of pDataSet: the SET columns in column order, then the key's original values.
-        ''' </summary>
-        Public Function GENCODE_CommandSQL_UpdateParametres(ByVal pCommand As System.Data.Common.DbCommand, ByVal pDataSet As DataSet)
-            Dim lTable As DataTable = pDataSet.Tables(0)
-            Dim lColonnes As New List(Of DataColumn)
-            For Each lColonne As DataColumn In lTable.Columns
-                If Array.IndexOf(lTable.PrimaryKey, lColonne) < 0 Then lColonnes.Add(lColonne)
-            Next
-            lColonnes.AddRange(lTable.PrimaryKey)
-            pCommand.Parameters.Clear()
-            For i As Integer = 0 To lColonnes.Count - 1
-                Dim lParametre As System.Data.Common.DbParameter = pCommand.CreateParameter()
-                lParametre.SourceColumn = lColonnes(i).ColumnName
-                If i >= lColonnes.Count - lTable.PrimaryKey.Length Then lParametre.SourceVersion = DataRowVersion.Original
-                pCommand.Parameters.Add(lParametre)
-            Next
-        End Function
-        ''' <summary>
         ''' Retourne la commande SQL UPDATE d'une table d'un dataset
         ''' </summary>
         ''' <param name="pDataSet">Le dataset</param>

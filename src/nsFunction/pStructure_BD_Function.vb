@@ -472,7 +472,7 @@ L0:
         MsgBox("Erreur n°" & Err.Number & " : " & Err.Description & _
         vbCrLf & vbCrLf & "SQL : " & vbCrLf & _
         SQL, MsgBoxStyle.Critical)
-        Resume Next
+        Exit Function
     End Function
 
     Public Function Affiche(ByVal pSql As String, ByRef pCombo As ComboBox) As Hashtable

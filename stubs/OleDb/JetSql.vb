@@ -1,7 +1,8 @@
 ' Stand-in for the Jet OLE DB provider (System.Data.OleDb), which does not run under Mono.
 ' It keeps the Access database in a SQLite file: this part translates the Jet SQL that SQLite
-' lacks (date literals, & concatenation, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP INDEX ... ON)
-' and rebuilds a table the way SQLite documents it for the changes its ALTER TABLE cannot make.
+' lacks (date literals, & concatenation, / division, ALTER COLUMN, ADD/DROP CONSTRAINT, DROP
+' INDEX ... ON) and rebuilds a table the way SQLite documents it for the changes its ALTER TABLE
+' cannot make.
 Imports System.Collections.Generic
 Imports System.Data.Common
 Imports System.Globalization
@@ -21,7 +22,8 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' Date literals #MM/dd/yyyy[ HH:mm:ss]# outside quoted text become 'yyyy-MM-dd HH:mm:ss',
-        ''' the concatenation &amp; becomes ||, and DROP INDEX i ON t becomes DROP INDEX i.
+        ''' the concatenation &amp; becomes ||, / divides in floating point as Jet's does (a*1.0/b),
+        ''' and DROP INDEX i ON t becomes DROP INDEX i.
         ''' </summary>
         Public Function Translate(ByVal pSql As String) As String
             Dim lOut As New StringBuilder()
@@ -45,6 +47,9 @@ Namespace Global.System.Data.OleDb
                 End If
                 If c = "&"c Then
                     lOut.Append("||")
+                    i += 1
+                ElseIf c = "/"c Then
+                    lOut.Append("*1.0/")
                     i += 1
                 ElseIf lClose < 0 Then
                     lOut.Append(c)

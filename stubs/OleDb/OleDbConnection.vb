@@ -28,6 +28,7 @@ Namespace Global.System.Data.OleDb
                 Return mConnectionString
             End Get
             Set(ByVal value As String)
+                If State <> ConnectionState.Closed Then Throw New InvalidOperationException("The connection string cannot be changed while the connection is open.")
                 mConnectionString = value
             End Set
         End Property

@@ -15,6 +15,8 @@ Public Class BaseDonneTests
         ModgenBD.clBaseDonne.ConnectClose()
         Assert.False(ModgenBD.Initialise(Jet(lFile & ".absent")))
         Assert.True(ModgenBD.Initialise(Jet(lFile)))
+        Assert.False(ModgenBD.Initialise(Jet(lFile & ".absent")))
+        Assert.Equal("Un", ModgenBD.clBaseDonne.ExecuteScalar("Select [Libelle] From [TBL_PK] Where [ID] = 1"))
         ModgenBD.clBaseDonne.ConnectClose()
         ModgenBD.Initialise_Access(lFile, "admin", "secret")
         Assert.Equal("access " & lFile, ModgenBD.clBaseDonne.TypeBase & " " & ModgenBD.clBaseDonne.CheminUtiliser)
@@ -93,6 +95,7 @@ Public Class BaseDonneTests
         ModgenBD.clBaseDonne.Execute("CREATE TABLE [TProprieter] ([X] INTEGER)")
         ModgenBD.clBaseDonne.Execute("INSERT INTO [TProprieter] ([X]) VALUES (1)")
         Assert.Equal(7.5, ModgenBD.clBaseDonne.MathCalcul("2*3" & vbCrLf & "+1.5"))
+        Assert.Equal(3.5, ModgenBD.clBaseDonne.MathCalcul("7/2"))
     End Sub
 
     <Fact>

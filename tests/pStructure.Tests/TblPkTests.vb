@@ -103,6 +103,43 @@ Public Class TblPkTests
     End Sub
 
     <Fact>
+    Public Sub Where_OnTextWithAnApostrophe_FindsItsRow()
+        Dim lTable As zClass_TBL_PK = Table()
+        lTable.Ajouter(3, "Prune d'Ente", "p")
+        lTable.clWhere.Nouveau()
+        lTable.clWhere.Add(eTBL_PK.Libelle, EnumSigne.Str_Egale, "Prune d'Ente")
+        Dim lCombo As New ComboBox
+        lTable.Affiche(lCombo, eTBL_PK.Description)
+        Assert.Equal({"p"}, lCombo.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DataGrid_AppliqueStyleInAffiche_EditsAComboColumnWithItsCombo()
+        Dim lTable As zClass_TBL_PK = Table()
+        Dim lValeurs As New Collection
+        lValeurs.Add("Un") : lValeurs.Add("Deux")
+        Tables.ModFunction.TBL_PK.Colonnes.Libelle.Style = nsFunction.ModFonction.EnumDataGridStyle.Combo
+        Tables.ModFunction.TBL_PK.Colonnes.Libelle.Valeurs = lValeurs
+        zClass_TBL_PK.clDataGridOption.AppliqueStyleInAffiche = True
+        Dim lForm As New Form
+        Dim lGrid As New DataGrid With {.Dock = DockStyle.Fill}
+        lForm.Controls.Add(lGrid)
+        lForm.Show()
+        Try
+            zClass_TBL_PK.clDataGridOption.AllowEdit = True
+            lTable.Affiche(lGrid, eTBL_PK.Libelle, eTBL_PK.Description)
+            lGrid.CurrentCell = New DataGridCell(1, 0)
+            Dim lCombo As ComboBox = lGrid.Controls.OfType(Of ComboBox)().Single()
+            Assert.True(lCombo.Visible)
+            Assert.Equal("Deux", lCombo.Text)
+        Finally
+            Tables.ModFunction.TBL_PK.Colonnes.Libelle.Style = nsFunction.ModFonction.EnumDataGridStyle.Text
+            zClass_TBL_PK.clDataGridOption.AppliqueStyleInAffiche = False
+            lForm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Ligne_LoadsAddsAndUpdates()
         Table()
         Dim lLigne As New TBL_PK_Ligne(2)
