@@ -777,9 +777,9 @@ Public Class zClass_TBL_PK
                 End Select
             Next
 
+            vColumnStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
             ' Clearing first leaves exactly one table style, built from the current table, in
             ' place of any style added by an earlier call.
-            vColumnStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
             pDataGrid.TableStyles.Clear()
             pDataGrid.TableStyles.Add(vColumnStyle)
             vColumnStyle.Dispose()
