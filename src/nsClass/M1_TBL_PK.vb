@@ -31,6 +31,7 @@ Namespace nsClass
             Dim mIn As Object
 
             For mIndexRecherche = 0 To Count - 1
+                If lDataSet.Tables(0).Rows(mIndexRecherche).RowState = DataRowState.Deleted Then Continue For
                 mIn = Me(mIndexRecherche, pChamps)
                 mFind = pFind
 
@@ -128,6 +129,7 @@ Namespace nsClass
             End If
 
             For mIndex = 0 To Count - 1
+                If lDataSet.Tables(0).Rows(mIndex).RowState = DataRowState.Deleted Then Continue For
                 If mCol.Count > 0 Then
                     'Cree une Ligne
                     pListView.Items.Add(Item(mIndex, CType(mCol.Item(1), eTBL_PK)))
@@ -135,7 +137,7 @@ Namespace nsClass
                 'Ajoute des col
                 If mCol.Count > 1 Then
                     For mIndexCol = 2 To mCol.Count
-                        pListView.Items.Item(mIndex).SubItems.Add(Item(mIndex, CType(mCol.Item(mIndexCol), eTBL_PK)))
+                        pListView.Items.Item(pListView.Items.Count - 1).SubItems.Add(Item(mIndex, CType(mCol.Item(mIndexCol), eTBL_PK)))
                     Next
                 End If
             Next mIndex
@@ -216,13 +218,13 @@ Namespace nsClass
 
             Try
                 lAdapter.Update(lDataSet, "TBL_PK")
+                lDataSet.AcceptChanges()
+                lDataSet.Dispose()
+                lAdapter.Fill(lDataSet, "TBL_PK")
             Catch exp As Exception
                 MsgBox(exp.Message)
             Finally
                 mCmdBuilder.Dispose() : mCmdBuilder = Nothing
-                lDataSet.AcceptChanges()
-                lDataSet.Dispose()
-                lAdapter.Fill(lDataSet, "TBL_PK")
                 ModgenBD.clBaseDonne.BaseDonne.Close()
             End Try
 

@@ -25,6 +25,7 @@ Public Class TBL_FK_DataSet
         Dim lValueFind As Object
 
         For i = 0 To Me.Count - 1
+            If lDataSet.Tables(0).Rows(i).RowState = DataRowState.Deleted Then Continue For
             lValuePK = Me.Item(i, pChamps)
             lValueFind = pFind
             If pTrim = True Then
@@ -113,15 +114,16 @@ Public Class TBL_FK_DataSet
             Next r
         End If
         For a = 0 To Me.Count - 1
-
+            ' A row marked deleted by Remove is not shown.
+            If lDataSet.Tables(0).Rows(a).RowState = DataRowState.Deleted Then Continue For
             If col.Count > 0 Then
                 pListView.Items.Add(Me.Item(a, col(1)))
             End If
             If col.Count > 1 Then
                 For b = 2 To col.Count
-                    ' This uses item index a, which only matches data row a because the list was
-                    ' cleared and exactly one item is added per row.
-                    pListView.Items.Item(a).SubItems.Add(Me.Item(a, col(b)))
+                    ' The row's item is the last one added, since the list was cleared and one
+                    ' item is added per row shown.
+                    pListView.Items.Item(pListView.Items.Count - 1).SubItems.Add(Me.Item(a, col(b)))
                 Next b
             End If
         Next a
@@ -219,21 +221,19 @@ Public Class TBL_FK_DataSet
             Me.lAdapter.DeleteCommand = lMyCmdBuilder.GetDeleteCommand
         End If
 
-        ' Even when saving fails, the Finally block accepts all pending changes and refills the
-        ' table. Changes that did not reach the database are then no longer pending and a later
-        ' Update does not send them.
+        ' Pending changes are accepted and the table refilled only once saving succeeded. When it
+        ' fails, the changes that did not reach the database stay pending for a later Update.
         Try
             Me.lAdapter.Update(lDataSet, "TBL_FK")
+            Me.lDataSet.AcceptChanges()
+            Me.lDataSet.Dispose()
+            Me.lAdapter.Fill(lDataSet, "TBL_FK")
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
 
             lMyCmdBuilder.Dispose()
             lMyCmdBuilder = Nothing
-
-            Me.lDataSet.AcceptChanges()
-            Me.lDataSet.Dispose()
-            Me.lAdapter.Fill(lDataSet, "TBL_FK")
 
 
             ' The connection is closed after every update, even if it was already open before.

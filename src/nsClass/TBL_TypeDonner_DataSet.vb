@@ -23,10 +23,11 @@ Namespace nsClass
 
         Public Function Existe(ByVal pFind As Object, ByVal pChamps As eTBL_TypeDonner, ByVal pTrim As Boolean, ByVal pNoCase As Boolean) As Integer
             ' Returns the index of the first row whose field matches, or -1 when none does or the
-            ' table is empty.
+            ' table is empty. Rows marked deleted by Remove are skipped.
             Dim XX As Integer, lTmp1, lTmp2
 
             For XX = 0 To Count() - 1
+                If lDataSet.Tables(0).Rows(XX).RowState = DataRowState.Deleted Then Continue For
                 ' DBNull fields come through the typed getters, so they compare as "" or 0 and
                 ' never as null.
                 lTmp1 = Me(XX, pChamps)
@@ -115,14 +116,15 @@ Namespace nsClass
             End If
 
             For XX = 0 To Count() - 1
-                ' The item index matches the row index because the list was cleared and items are
-                ' added in row order. With no columns chosen, no items are added.
+                ' A row marked deleted by Remove is not shown, so the row's item is the last one
+                ' added. With no columns chosen, no items are added.
+                If lDataSet.Tables(0).Rows(XX).RowState = DataRowState.Deleted Then Continue For
                 If lColumns.Count() > 0 Then pListView.Items.Add(Me(XX, lColumns.Item(1)))
                 If lColumns.Count() > 1 Then
                     ' The Collection is 1-based, so the first chosen field is the item text and
                     ' fields 2 and up are subitems.
                     For YY = 2 To lColumns.Count
-                        pListView.Items(XX).SubItems.Add(Me(XX, lColumns.Item(YY)))
+                        pListView.Items(pListView.Items.Count - 1).SubItems.Add(Me(XX, lColumns.Item(YY)))
                     Next
                 End If
             Next
@@ -216,14 +218,8 @@ Namespace nsClass
                 ' The table name must match the one given to Fill in Load, because Count and the
                 ' accessors always read Tables(0).
                 lAdapter.Update(lDataSet, "TBL_TypeDonner")
-
-            Catch Exc As Exception
-                MsgBox(Exc.Message)
-            Finally
-                lBld.Dispose()
-                lBld = Nothing
-                ' This runs even when Update failed, so pending changes are marked accepted and
-                ' lost rather than kept for a retry.
+                ' This runs only when Update succeeded; when it fails, pending changes are kept
+                ' for a retry.
                 lDataSet.AcceptChanges()
 
                 lDataSet.Dispose()
@@ -231,6 +227,11 @@ Namespace nsClass
                 ' same key be refreshed instead of duplicated.
                 lAdapter.Fill(lDataSet, "TBL_TypeDonner")
 
+            Catch Exc As Exception
+                MsgBox(Exc.Message)
+            Finally
+                lBld.Dispose()
+                lBld = Nothing
                 ModgenBD.clBaseDonne.BaseDonne.Close()
             End Try
 

@@ -199,15 +199,17 @@ Public Class zzCol_TBL_TypeDonner_PWhere
     Public Function Sql() As String
         Dim mSql As String
         Dim mI As Short
+        Dim mAndOr As EnumAndOr
 
-        ' The last entry's joiner is forced to Aucun, so the clause never ends on a dangling " And
-        ' " or " or ". This overwrites the stored entry, not a copy.
-        If Count() > 0 Then Item(Count).AndOr = EnumAndOr.Aucun
+        ' The last entry's joiner is set to Aucun while the clause is built, so it never ends on a
+        ' dangling " And " or " or ", and is put back afterwards for a condition added later.
+        If Count() > 0 Then mAndOr = Item(Count).AndOr : Item(Count).AndOr = EnumAndOr.Aucun
 
         ' A Collection is indexed from 1 to Count.
         For mI = 1 To Count()
             mSql = mSql & Item(mI).Sql
         Next
+        If Count() > 0 Then Item(Count).AndOr = mAndOr
         ' WhereSupp is appended after the list's own conditions with " and ". Empty on both sides
         ' gives "", so callers can append the result unconditionally.
         If mSql = "" And WhereSupp = "" Then

@@ -446,15 +446,15 @@ Public Class zClass_TBL_FK
     End Function
 
     Public Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_FK) As String
-        Affiche(pListeView, Colonne1, eTBL_FK.Aucun, eTBL_FK.Aucun, eTBL_FK.Aucun)
+        Return Affiche(pListeView, Colonne1, eTBL_FK.Aucun, eTBL_FK.Aucun, eTBL_FK.Aucun)
     End Function
 
     Public Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_FK, ByVal Colonne2 As eTBL_FK) As String
-        Affiche(pListeView, Colonne1, Colonne2, eTBL_FK.Aucun, eTBL_FK.Aucun)
+        Return Affiche(pListeView, Colonne1, Colonne2, eTBL_FK.Aucun, eTBL_FK.Aucun)
     End Function
 
     Public Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_FK, ByVal Colonne2 As eTBL_FK, ByVal Colonne3 As eTBL_FK) As String
-        Affiche(pListeView, Colonne1, Colonne2, Colonne3, eTBL_FK.Aucun)
+        Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, eTBL_FK.Aucun)
     End Function
 
     Public Function Affiche(ByRef pListeView As ListView) As Object
@@ -557,8 +557,9 @@ Public Class zClass_TBL_FK
                         'ajoute la colonne
                         If AutoAddPKey = False Then
                             lTableStyle.GridColumnStyles.Add(lColumn_ID)
+                        Else
+                            lColumn_ID.Dispose()
                         End If
-                        lColumn_ID.Dispose()
                         lColumn_ID = Nothing
                     Case "id_pk"
                         'Cree la colonne
@@ -625,7 +626,6 @@ Public Class zClass_TBL_FK
 
                         'ajoute la colonne
                         lTableStyle.GridColumnStyles.Add(lColumn_ID_PK)
-                        lColumn_ID_PK.Dispose()
                         lColumn_ID_PK = Nothing
 
 
@@ -695,7 +695,6 @@ Public Class zClass_TBL_FK
 
                         'ajoute la colonne
                         lTableStyle.GridColumnStyles.Add(lColumn_Libelle)
-                        lColumn_Libelle.Dispose()
                         lColumn_Libelle = Nothing
 
 
@@ -765,7 +764,6 @@ Public Class zClass_TBL_FK
 
                         'ajoute la colonne
                         lTableStyle.GridColumnStyles.Add(lColumn_Description)
-                        lColumn_Description.Dispose()
                         lColumn_Description = Nothing
 
                 End Select
@@ -774,7 +772,6 @@ Public Class zClass_TBL_FK
             lTableStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
             pDataGrid.TableStyles.Clear()
             pDataGrid.TableStyles.Add(lTableStyle)
-            lTableStyle.Dispose()
             lTableStyle = Nothing
         End Function
 
@@ -874,18 +871,19 @@ Public Class zClass_TBL_FK
         'Applique les format sur les colonne
         If clDataGridOption.AppliqueStyleInAffiche Then Call clDataGridOption.AppliqueStyle(pDataGrid)
 
+        Return PSelect
     End Function
 
     Public Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_FK) As String
-        Affiche(pDataGrid, Colonne1, eTBL_FK.Aucun, eTBL_FK.Aucun, eTBL_FK.Aucun)
+        Return Affiche(pDataGrid, Colonne1, eTBL_FK.Aucun, eTBL_FK.Aucun, eTBL_FK.Aucun)
     End Function
 
     Public Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_FK, ByVal Colonne2 As eTBL_FK) As String
-        Affiche(pDataGrid, Colonne1, Colonne2, eTBL_FK.Aucun, eTBL_FK.Aucun)
+        Return Affiche(pDataGrid, Colonne1, Colonne2, eTBL_FK.Aucun, eTBL_FK.Aucun)
     End Function
 
     Public Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_FK, ByVal Colonne2 As eTBL_FK, ByVal Colonne3 As eTBL_FK) As String
-        Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, eTBL_FK.Aucun)
+        Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, eTBL_FK.Aucun)
     End Function
 
     '-- Special ComboBox

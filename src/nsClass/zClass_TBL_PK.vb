@@ -384,10 +384,10 @@ Public Class zClass_TBL_PK
 
     End Function
     Public Overloads Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_PK) As String
-        Affiche(pListeView, Colonne1, eTBL_PK.Aucun, eTBL_PK.Aucun)
+        Return Affiche(pListeView, Colonne1, eTBL_PK.Aucun, eTBL_PK.Aucun)
     End Function
     Public Overloads Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_PK, ByVal Colonne2 As eTBL_PK) As String
-        Affiche(pListeView, Colonne1, Colonne2, eTBL_PK.Aucun)
+        Return Affiche(pListeView, Colonne1, Colonne2, eTBL_PK.Aucun)
     End Function
 
     ''' <summary>
@@ -469,12 +469,13 @@ Public Class zClass_TBL_PK
 
         If clDataGridOption.AppliqueStyleInAffiche Then clDataGridOption.AppliqueStyle(pDataGrid)
 
+        Return vSQL
     End Function
     Public Overloads Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_PK) As String
-        Affiche(pDataGrid, Colonne1, eTBL_PK.Aucun, eTBL_PK.Aucun)
+        Return Affiche(pDataGrid, Colonne1, eTBL_PK.Aucun, eTBL_PK.Aucun)
     End Function
     Public Overloads Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_PK, ByVal Colonne2 As eTBL_PK) As String
-        Affiche(pDataGrid, Colonne1, Colonne2, eTBL_PK.Aucun)
+        Return Affiche(pDataGrid, Colonne1, Colonne2, eTBL_PK.Aucun)
     End Function
 
     'Affiche DATASET
@@ -694,8 +695,7 @@ Public Class zClass_TBL_PK
                         ' The ID style is built in every case but added only when AutoAddPKey is
                         ' False. Otherwise the key column is already hidden through its column
                         ' mapping and needs no visible style.
-                        If AutoAddPKey = False Then vColumnStyle.GridColumnStyles.Add(vClTypeDonneAccess)
-                        vClTypeDonneAccess.Dispose()
+                        If AutoAddPKey = False Then vColumnStyle.GridColumnStyles.Add(vClTypeDonneAccess) Else vClTypeDonneAccess.Dispose()
                         vClTypeDonneAccess = Nothing
 
                     Case "libelle"
@@ -733,7 +733,6 @@ Public Class zClass_TBL_PK
 
                         vClStyle = Nothing
                         vColumnStyle.GridColumnStyles.Add(vClTypeDonneText)
-                        vClTypeDonneText.Dispose()
                         vClTypeDonneText = Nothing
 
                     Case "description"
@@ -771,7 +770,6 @@ Public Class zClass_TBL_PK
 
                         vClStyle = Nothing
                         vColumnStyle.GridColumnStyles.Add(vClTypeDonneDate)
-                        vClTypeDonneDate.Dispose()
                         vClTypeDonneDate = Nothing
 
                 End Select
@@ -782,7 +780,6 @@ Public Class zClass_TBL_PK
             ' place of any style added by an earlier call.
             pDataGrid.TableStyles.Clear()
             pDataGrid.TableStyles.Add(vColumnStyle)
-            vColumnStyle.Dispose()
             vColumnStyle = Nothing
 
         End Function

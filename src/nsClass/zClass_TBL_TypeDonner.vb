@@ -557,35 +557,35 @@ Namespace nsClass
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner, ByVal Colonne7 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner, ByVal Colonne7 As eTBL_TypeDonner, ByVal Colonne8 As eTBL_TypeDonner) As String
-            Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, Colonne8, eTBL_TypeDonner.Aucun)
+            Return Affiche(pListeView, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, Colonne8, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pListeView As System.Windows.Forms.ListView)
@@ -663,8 +663,7 @@ Namespace nsClass
                                 If TBL_TypeDonner.Colonnes.ID.NullText = "" Then .NullText = "" Else .NullText = TBL_TypeDonner.Colonnes.ID.NullText
                             End With
 
-                            If Not AutoAddPKey Then MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ID)
-                            MyDataGrid_Column_ID.Dispose()
+                            If Not AutoAddPKey Then MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ID) Else MyDataGrid_Column_ID.Dispose()
                             MyDataGrid_Column_ID = Nothing
 
                         Case "nom"
@@ -704,7 +703,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_Nom)
-                            MyDataGrid_Column_Nom.Dispose()
                             MyDataGrid_Column_Nom = Nothing
 
                         Case "prenom"
@@ -744,7 +742,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_Prenom)
-                            MyDataGrid_Column_Prenom.Dispose()
                             MyDataGrid_Column_Prenom = Nothing
 
                         Case "ages"
@@ -784,7 +781,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_Ages)
-                            MyDataGrid_Column_Ages.Dispose()
                             MyDataGrid_Column_Ages = Nothing
 
                         Case "datenaissance"
@@ -824,7 +820,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_DateNaissance)
-                            MyDataGrid_Column_DateNaissance.Dispose()
                             MyDataGrid_Column_DateNaissance = Nothing
 
                         Case "champslongeur50"
@@ -864,7 +859,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ChampsLongeur50)
-                            MyDataGrid_Column_ChampsLongeur50.Dispose()
                             MyDataGrid_Column_ChampsLongeur50 = Nothing
 
                         Case "champsreeldouble"
@@ -904,7 +898,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ChampsReelDouble)
-                            MyDataGrid_Column_ChampsReelDouble.Dispose()
                             MyDataGrid_Column_ChampsReelDouble = Nothing
 
                         Case "champsmemo"
@@ -944,7 +937,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ChampsMemo)
-                            MyDataGrid_Column_ChampsMemo.Dispose()
                             MyDataGrid_Column_ChampsMemo = Nothing
 
                         Case "champsoctet"
@@ -984,7 +976,6 @@ Namespace nsClass
                             End With
 
                             MyDataGrid_TableStyle.GridColumnStyles.Add(MyDataGrid_Column_ChampsOctet)
-                            MyDataGrid_Column_ChampsOctet.Dispose()
                             MyDataGrid_Column_ChampsOctet = Nothing
 
                     End Select
@@ -992,7 +983,6 @@ Namespace nsClass
                 MyDataGrid_TableStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
                 pDataGrid.TableStyles.Clear()
                 pDataGrid.TableStyles.Add(MyDataGrid_TableStyle)
-                MyDataGrid_TableStyle.Dispose()
                 MyDataGrid_TableStyle = Nothing
             End Function
 
@@ -1112,38 +1102,39 @@ Namespace nsClass
             pDataGrid.DataSource = clDataGridOption.lDataTable_DataGrid.lDataTable
             nsFunction.ModFonction.DataGrid_Access(pDataGrid, clDataGridOption.AllowDelete, clDataGridOption.AllowEdit, clDataGridOption.AllowNew)
             If clDataGridOption.AppliqueStyleInAffiche Then clDataGridOption.AppliqueStyle(pDataGrid)
+            Return strSql
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner, ByVal Colonne7 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, eTBL_TypeDonner.Aucun, eTBL_TypeDonner.Aucun)
         End Function
 
         Public Function Affiche(ByRef pDataGrid As System.Windows.Forms.DataGrid, ByVal Colonne1 As eTBL_TypeDonner, ByVal Colonne2 As eTBL_TypeDonner, ByVal Colonne3 As eTBL_TypeDonner, ByVal Colonne4 As eTBL_TypeDonner, ByVal Colonne5 As eTBL_TypeDonner, ByVal Colonne6 As eTBL_TypeDonner, ByVal Colonne7 As eTBL_TypeDonner, ByVal Colonne8 As eTBL_TypeDonner) As String
-            Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, Colonne8, eTBL_TypeDonner.Aucun)
+            Return Affiche(pDataGrid, Colonne1, Colonne2, Colonne3, Colonne4, Colonne5, Colonne6, Colonne7, Colonne8, eTBL_TypeDonner.Aucun)
         End Function
 #End Region
 

@@ -166,7 +166,9 @@ Public Class zzCol_TBL_PK_PWhere
     End Function
     Public Function Sql() As String
 
+        Dim lAndOr As EnumAndOr
         If Count() > 0 Then
+            lAndOr = Me(Count()).AndOr
             Me(Count()).AndOr = EnumAndOr.Aucun
         End If
 
@@ -175,6 +177,7 @@ Public Class zzCol_TBL_PK_PWhere
         For i = 1 To Count()
             lSql = lSql & Me(i).Sql
         Next
+        If Count() > 0 Then Me(Count()).AndOr = lAndOr
         If lSql = "" And WhereSupp = "" Then
             Sql = ""
         ElseIf lSql = "" Then

@@ -67,7 +67,9 @@ Namespace nsClass
 #Region "Sql"
 
         Public Function Sql() As String
+            Dim lAndOr As EnumAndOr
             If Count() > 0 Then
+                lAndOr = Item(Count()).AndOr
                 Item(Count()).AndOr = EnumAndOr.Aucun
             End If
 
@@ -77,6 +79,7 @@ Namespace nsClass
             For i = 1 To Count()
                 pSql = pSql & Item(i).Sql
             Next
+            If Count() > 0 Then Item(Count()).AndOr = lAndOr
 
             'Vérifie si le mvarWhereSupp est vide
             If pSql = "" And mvarWhereSupp = "" Then

@@ -241,11 +241,11 @@ zLbLzNz:
         Public Function DataGrid_Access(ByRef pDataGrid As Windows.Forms.DataGrid, ByVal pAllowDelete As Boolean, ByVal pAllowEdit As Boolean, ByVal pAllowNew As Boolean)
             Dim bm As Windows.Forms.CurrencyManager
             Dim dv As DataView
-            Dim bc As New Windows.Forms.BindingContext
+            Dim bc As Windows.Forms.BindingContext = If(pDataGrid.BindingContext, New Windows.Forms.BindingContext)
 
-            ' The new BindingContext gives its own CurrencyManager, but its List must be a
-            ' DataView (a DataTable binds through its default view). The Allow flags are set on
-            ' that view, so every binding to it sees them.
+            ' The grid's own BindingContext (a new one while the grid has none) gives the
+            ' CurrencyManager whose List is the grid's DataView (a DataTable binds through its
+            ' default view). The Allow flags are set on that view, so the grid sees them.
             bm = bc.Item(pDataGrid.DataSource, pDataGrid.DataMember)
             dv = bm.List
             dv.AllowDelete = pAllowDelete

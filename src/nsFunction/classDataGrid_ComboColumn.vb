@@ -49,8 +49,8 @@ Public Class classDataGrid_ComboColumn
         If (Not isEditing) Then Return True
         isEditing = False
 
-        ' With no selected item the cell keeps its value. A failed cast or write is swallowed, and
-        ' Commit still returns True.
+        ' With no selected item the cell keeps its value. A failed cast or write makes Commit
+        ' return False, so the grid does not take the edit as done.
         Try
             ' Obtenir la valeur nouvelle à partir du contrôle et la définir dans le DataGrid
             If lCombo.SelectedItem Is Nothing Then
@@ -62,6 +62,7 @@ Public Class classDataGrid_ComboColumn
             End If
 
         Catch
+            Return False
         End Try
         Invalidate()
         Return True

@@ -32,14 +32,14 @@ Public Class classDataGrid_TimePickerColumn
         If (Not isEditing) Then Return True
         isEditing = False
 
-        ' A failed write is swallowed, and Commit still returns True so the grid can leave the
-        ' cell.
+        ' A failed write makes Commit return False, so the grid does not take the edit as done.
         Try
             ' Obtenir la valeur nouvelle à partir du contrôle et la définir dans le DataGrid
             Dim newValue As DateTime
             newValue = timePicker.Value
             SetColumnValueAtRow(dataSource, rowNum, newValue)
         Catch
+            Return False
         End Try
         Invalidate()
         Return True

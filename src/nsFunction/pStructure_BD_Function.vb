@@ -426,6 +426,7 @@ L0:
         Exit Function
 
 L0:
+        If pErreurReturnVide = True And Not lrs Is Nothing Then lrs.Close()
         If pErreurReturnVide = True Then Valeur = "" : Exit Function
 
         MsgBox("Erreur n°" & Err.Number & " : " & Err.Description & _
@@ -497,7 +498,7 @@ L0:
             pCombo.Items.Add(Nz((lRS.GetValue(0))))
             Try
                 lhash.Add(lRS.GetValue(0), lRS.GetValue(1))
-                If pIdSelect <> Nothing Then
+                If Not pIdSelect Is Nothing Then
                     If lRS.GetValue(1) = pIdSelect Then lCleSelect = lRS.GetValue(0)
                 End If
             Catch ex As Exception

@@ -468,9 +468,9 @@ Public Class ClassBaseDonnerStructure
                             aStructFK.PK_TABLE_NAME = ""
                         End Try
                         Try
-                            aStructFK.FK_TABLE_SCHEMA = CStr(aDataRow.Item("FK_TABLE_SCHEMA"))
+                            aStructFK.PK_TABLE_SCHEMA = CStr(aDataRow.Item("PK_TABLE_SCHEMA"))
                         Catch ex As Exception
-                            aStructFK.FK_TABLE_SCHEMA = ""
+                            aStructFK.PK_TABLE_SCHEMA = ""
                         End Try
                         Try
                             aStructFK.UPDATE_RULE = CStr(aDataRow.Item("UPDATE_RULE"))

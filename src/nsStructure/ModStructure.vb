@@ -511,12 +511,12 @@ Namespace nsStructure
             Dim lCol As New Collection
             Dim lInfo As Struct_ForeignKey
 
-            lInfo.FK_COLUMN_NAME = "ID"
+            lInfo.FK_COLUMN_NAME = "ID_PK"
             lInfo.FK_NAME = "TBL_PKTBL_FK"
-            lInfo.FK_TABLE_NAME = "TBL_PK"
-            lInfo.PK_COLUMN_NAME = "ID_PK"
+            lInfo.FK_TABLE_NAME = "TBL_FK"
+            lInfo.PK_COLUMN_NAME = "ID"
             lInfo.PK_NAME = "PrimaryKey"
-            lInfo.PK_TABLE_NAME = "TBL_FK"
+            lInfo.PK_TABLE_NAME = "TBL_PK"
 
             lCol.Add(lInfo)
 

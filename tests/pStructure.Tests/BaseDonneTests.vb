@@ -38,6 +38,10 @@ Public Class BaseDonneTests
         Assert.Equal("d", lDeuxieme)
         Assert.Equal("d", ModgenBD.clBaseDonne.Valeur("Select [Libelle], [Description] From [TBL_PK] Where [ID] = 2", "Description"))
         Assert.Equal("", ModgenBD.Valeur("Select [Libelle] From [TBL_PK] Where [ID] = 9"))
+        ' A column missing from the result gives "" and leaves no reader open: the only statement
+        ' that SQLite runs is the one counting them.
+        Assert.Equal("", ModgenBD.clBaseDonne.Valeur("Select [Libelle] From [TBL_PK]", "Absent"))
+        Assert.Equal(1L, CLng(ModgenBD.clBaseDonne.ExecuteScalar("Select Count(*) From sqlite_stmt Where busy")))
     End Sub
 
     <Fact>
@@ -87,6 +91,7 @@ Public Class BaseDonneTests
         Assert.True(lReader.Read())
         Assert.Equal("Deux", lReader("Libelle"))
         lReader.Close()
+        Assert.Equal(1, TestDb.Boxes(Sub() Assert.Null(lBase.Enregistrement("Select [X] From [TBL_Absente]"))))
     End Sub
 
     <Fact>
@@ -170,6 +175,17 @@ Public Class BaseDonneTests
         lGrid.DataSource = lTable.lDataTable
         ModFonction.DataGrid_Access(lGrid, False, True, False)
         Assert.Equal("False True False", lTable.lDataTable.DefaultView.AllowDelete & " " & lTable.lDataTable.DefaultView.AllowEdit & " " & lTable.lDataTable.DefaultView.AllowNew)
+
+        ' A grid on a form, bound to a data set and a table name, gets the flags on its own view.
+        Dim lSet As New DataSet
+        lSet.Tables.Add(lTable.lDataTable.Copy())
+        Using lForm As New Form
+            Dim lBound As New DataGrid
+            lForm.Controls.Add(lBound)
+            lBound.SetDataBinding(lSet, "TBL_PK")
+            ModFonction.DataGrid_Access(lBound, False, False, False)
+            Assert.False(CType(CType(lBound.BindingContext(lSet, "TBL_PK"), CurrencyManager).List, DataView).AllowNew)
+        End Using
     End Sub
 
     <Fact>

@@ -15,4 +15,9 @@ Public Class StructureSqlTests
                      lStru.SQL(ModgenBD.EnumTypeBaseDonne.Const_TypeBaseDonne_Access))
     End Sub
 
+    <Fact>
+    Public Sub ColumnAdd_AutoNumber_GivesTheSqlType()
+        Assert.Equal("ALTER TABLE [T] ADD COLUMN [N] COUNTER", nsStructure.nsFunctionStructure.ModStructureDataBase.TABLE_Champs_ADD("T", "N", "NumeroAuto", 0, ModgenBD.EnumTypeBaseDonne.Const_TypeBaseDonne_Access))
+    End Sub
+
 End Class

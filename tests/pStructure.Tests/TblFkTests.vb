@@ -110,6 +110,8 @@ Public Class TblFkTests
         lTable.Affiche(lView)
         Assert.Equal("Nom", lView.Columns(0).Text)
         Assert.Equal({"C", "B"}, lView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+        lTable.clWhere.Add(eTBL_FK.ID, EnumSigne.Egale, 3)
+        Assert.Equal(" Where ([ID_PK] = 1 or [Libelle] = 'B') And [ID] = 3 and [ID] > 1", lTable.clWhere.Sql)
     End Sub
 
     <Fact>
@@ -138,13 +140,23 @@ Public Class TblFkTests
         lSet.Item(0).Libelle = "A2"
         lSet.Add(3, 2, "C", Nothing)
         lSet.Remove(1)
+        Assert.Equal(2, lSet.Existe("C", eTBL_FK.Libelle))
+        Dim lView As New ListView
+        lSet.Affiche(lView, eTBL_FK.Libelle)
+        Assert.Equal({"A2", "C"}, lView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         lSet.Update()
         Assert.Equal("A2,C", Libelles())
 
-        Dim lView As New ListView
         lSet.Affiche(lView, eTBL_FK.Libelle, eTBL_FK.ID)
         Assert.Equal("[Libelle]", lView.Columns(0).Text)
         Assert.Equal("3", lView.Items(1).SubItems(1).Text)
+
+        ' A row that the database refuses (no TBL_PK 9) stays pending for the next Update.
+        lSet.Add(4, 9, "D", Nothing)
+        Assert.Equal(1, TestDb.Boxes(Sub() lSet.Update()))
+        lSet.Item(lSet.Existe("D", eTBL_FK.Libelle)).ID_PK = 1
+        Assert.Equal(0, TestDb.Boxes(Sub() lSet.Update()))
+        Assert.Equal("A2,C,D", Libelles())
 
         Dim lOne As New TBL_FK_DataSet
         lOne.Load("[ID],[Libelle]", "[ID] = 3")

@@ -164,6 +164,7 @@ Public Class TblPkTests
         lSet.Item(0).Description = "u2"
         lSet.Add(3, "Trois", Nothing)
         lSet.Remove(1)
+        Assert.Equal(2, lSet.Existe("Trois", eTBL_PK.Libelle))
         lSet.Update()
         Assert.Equal("Un,Trois", Libelles())
 
@@ -174,6 +175,15 @@ Public Class TblPkTests
         Dim lOne As New TBL_PK_DataSet
         lOne.Load("[ID],[Libelle]", "[ID] = 3")
         Assert.Equal("Trois", lOne(0, eTBL_PK.Libelle))
+
+        ' A row that the database refuses (ID 1 is taken) stays pending for the next Update.
+        Dim lPart As New TBL_PK_DataSet
+        lPart.Load("*", "[ID] = 3")
+        lPart.Add(1, "Quatre", Nothing)
+        Assert.Equal(1, TestDb.Boxes(Sub() lPart.Update()))
+        lPart.Item(1).ID = 4
+        Assert.Equal(0, TestDb.Boxes(Sub() lPart.Update()))
+        Assert.Equal("Un,Trois,Quatre", Libelles())
     End Sub
 
     <Fact>

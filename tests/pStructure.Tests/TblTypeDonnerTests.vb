@@ -47,7 +47,13 @@ Public Class TblTypeDonnerTests
     <Fact>
     Public Sub Supprimer_ByDateAndDouble_ThenAll()
         Dim lTable As zClass_TBL_TypeDonner = Table()
-        lTable.Supprimer(pDateNaissance:=Naissance, pChampsReelDouble:=1.5)
+        Dim lCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            lTable.Supprimer(pDateNaissance:=Naissance, pChampsReelDouble:=1.5)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = lCulture
+        End Try
         Assert.Equal("Beta", Noms())
         lTable.Supprimer()
         Assert.Equal("", Noms())
@@ -168,14 +174,26 @@ Public Class TblTypeDonnerTests
         lSet.Item(0).DateNaissance = New Date(1999, 1, 2)
         lSet.Add("C", "Gamma", "Ga", 50, Naissance, "x", 0.5, "m", 3)
         lSet.Remove(1)
+        Assert.Equal(2, lSet.Existe("Gamma", eTBL_TypeDonner.Nom))
+        Dim lView As New ListView
+        lSet.Affiche(lView, eTBL_TypeDonner.Nom, eTBL_TypeDonner.Ages)
+        Assert.Equal({"Alpha 30", "Gamma 50"}, lView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray())
         lSet.Update()
         Assert.Equal("Alpha,Gamma", Noms())
         Assert.Equal(New Date(1999, 1, 2), New TBL_TypeDonner_Ligne("A").DateNaissance)
 
-        Dim lView As New ListView
         lSet.Affiche(lView, eTBL_TypeDonner.Nom, eTBL_TypeDonner.Ages)
         Assert.Equal("[Nom] [Ages]", lView.Columns(0).Text & " " & lView.Columns(1).Text)
         Assert.Equal(100, lView.Columns(0).Width)
+
+        ' A row that the database refuses (ID "A" is taken) stays pending for the next Update.
+        Dim lPart As New TBL_TypeDonner_DataSet
+        lPart.Load("*", "[ID] = 'C'")
+        lPart.Add("A", "Delta", "De", 60, Naissance, "x", 0.5, "m", 3)
+        Assert.Equal(1, TestDb.Boxes(Sub() lPart.Update()))
+        lPart.Item(1).ID = "D"
+        Assert.Equal(0, TestDb.Boxes(Sub() lPart.Update()))
+        Assert.Equal("Alpha,Gamma,Delta", Noms())
     End Sub
 
     <Fact>

@@ -33,6 +33,24 @@ Friend Module TestDb
         GetType(pStructure.F_Structure).GetMethod("B_MAJ_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pForm, {Nothing, EventArgs.Empty})
     End Sub
 
+    ''' <summary>Runs pAction, closing each message box that it shows, and counts the boxes.</summary>
+    Function Boxes(ByVal pAction As Action) As Integer
+        Dim lCount As Integer
+        Dim lTimer As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lForm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
+                                        If lForm.GetType().Name = "MessageBoxForm" Then lForm.Close() : lCount += 1
+                                    Next
+                                End Sub
+        lTimer.Start()
+        Try
+            pAction()
+        Finally
+            lTimer.Dispose()
+        End Try
+        Return lCount
+    End Function
+
     Private mReference As String
 
     ''' <summary>

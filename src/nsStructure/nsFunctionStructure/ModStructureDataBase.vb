@@ -330,7 +330,7 @@ Module ModStructureDataBase
             Case "Decimal".ToLower : Return "DECIMAL"
             Case "DateHeure".ToLower : Return "DATETIME"
             Case "Monetaire".ToLower : Return "MONEY"
-            Case "NumeroAuto".ToLower : Return "NuméroAuto"
+            Case "NumeroAuto".ToLower : Return "COUNTER"
             Case "OuiNon".ToLower : Return "BIT"
             Case "ObjetOLE".ToLower : Return "OLEOBJECT"
             Case "Lienhypertexte".ToLower : Return "TEXT"
