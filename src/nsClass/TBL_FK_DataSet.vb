@@ -110,7 +110,7 @@ Public Class TBL_FK_DataSet
         If col.Count > 0 Then
             ' Collection indexes start at 1.
             For r = 1 To col.Count
-                pListView.Columns.Add(ModFunction.TBL_FK.EnumToString(col(r)), CInt("100"), HorizontalAlignment.Left)
+                pListView.Columns.Add(ModFunction.TBL_FK.EnumToString(col(r)), 100, HorizontalAlignment.Left)
             Next r
         End If
         For a = 0 To Me.Count - 1

@@ -124,7 +124,7 @@ Namespace nsClass
             If mCol.Count > 0 Then
                 'Affiche les Col
                 For mIndex = 1 To mCol.Count
-                    pListView.Columns.Add(nsBDStructure.Tables.ModFunction.TBL_PK.EnumToString(CType(mCol.Item(mIndex), eTBL_PK)), CInt("100"), HorizontalAlignment.Left)
+                    pListView.Columns.Add(nsBDStructure.Tables.ModFunction.TBL_PK.EnumToString(CType(mCol.Item(mIndex), eTBL_PK)), 100, HorizontalAlignment.Left)
                 Next mIndex
             End If
 

@@ -217,10 +217,10 @@ Namespace nsClass
         ''' </summary>
         Public Function Ajouter(ByVal pID As String, ByVal pNom As String, ByVal pPrenom As String, ByVal pAges As Long, ByVal pDateNaissance As Date, ByVal pChampsLongeur50 As String, ByVal pChampsReelDouble As Double, ByVal pChampsMemo As String, ByVal pChampsOctet As Byte) As String
             If clOptions.VerifieTailleChamps Then
-                If Len(pID) > 50 Then If MsgBox("Depasement Capasiter [ID] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(50) & "] , Taille Texte Requette [" & CStr(Len(pID)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pID, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pID = Left(pID, 50)
-                If Len(pNom) > 255 Then If MsgBox("Depasement Capasiter [Nom] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(255) & "] , Taille Texte Requette [" & CStr(Len(pNom)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pNom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pNom = Left(pNom, 255)
-                If Len(pPrenom) > 255 Then If MsgBox("Depasement Capasiter [Prenom] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(255) & "] , Taille Texte Requette [" & CStr(Len(pPrenom)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pPrenom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pPrenom = Left(pPrenom, 255)
-                If Len(pChampsLongeur50) > 50 Then If MsgBox("Depasement Capasiter [ChampsLongeur50] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(50) & "] , Taille Texte Requette [" & CStr(Len(pChampsLongeur50)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pChampsLongeur50, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pChampsLongeur50 = Left(pChampsLongeur50, 50)
+                If Len(pID) > 50 Then If MsgBox("Depasement Capasiter [ID] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 50 & "] , Taille Texte Requette [" & Len(pID) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pID, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pID = Left(pID, 50)
+                If Len(pNom) > 255 Then If MsgBox("Depasement Capasiter [Nom] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 255 & "] , Taille Texte Requette [" & Len(pNom) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pNom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pNom = Left(pNom, 255)
+                If Len(pPrenom) > 255 Then If MsgBox("Depasement Capasiter [Prenom] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 255 & "] , Taille Texte Requette [" & Len(pPrenom) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pPrenom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pPrenom = Left(pPrenom, 255)
+                If Len(pChampsLongeur50) > 50 Then If MsgBox("Depasement Capasiter [ChampsLongeur50] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 50 & "] , Taille Texte Requette [" & Len(pChampsLongeur50) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pChampsLongeur50, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pChampsLongeur50 = Left(pChampsLongeur50, 50)
             End If
 
             Dim strSql As String
@@ -240,10 +240,10 @@ Namespace nsClass
         ''' </summary>
         Public Function Modifier(ByVal pID As String, ByVal pNom As String, ByVal pPrenom As String, ByVal pAges As Long, ByVal pDateNaissance As Date, ByVal pChampsLongeur50 As String, ByVal pChampsReelDouble As Double, ByVal pChampsMemo As String, ByVal pChampsOctet As Byte) As String
             If clOptions.VerifieTailleChamps Then
-                If Len(pID) > 50 Then If MsgBox("Depasement Capasiter [ID] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(50) & "] , Taille Texte Requette [" & CStr(Len(pID)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pID, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pID = Left(pID, 50)
-                If Len(pNom) > 255 Then If MsgBox("Depasement Capasiter [Nom] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(255) & "] , Taille Texte Requette [" & CStr(Len(pNom)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pNom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pNom = Left(pNom, 255)
-                If Len(pPrenom) > 255 Then If MsgBox("Depasement Capasiter [Prenom] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(255) & "] , Taille Texte Requette [" & CStr(Len(pPrenom)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pPrenom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pPrenom = Left(pPrenom, 255)
-                If Len(pChampsLongeur50) > 50 Then If MsgBox("Depasement Capasiter [ChampsLongeur50] Tronquer la chaine ?" & Chr(13) & Chr(10) & "Taille du champs [" & CStr(50) & "] , Taille Texte Requette [" & CStr(Len(pChampsLongeur50)) & "]" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Contenu de la variable:" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & pChampsLongeur50, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pChampsLongeur50 = Left(pChampsLongeur50, 50)
+                If Len(pID) > 50 Then If MsgBox("Depasement Capasiter [ID] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 50 & "] , Taille Texte Requette [" & Len(pID) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pID, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pID = Left(pID, 50)
+                If Len(pNom) > 255 Then If MsgBox("Depasement Capasiter [Nom] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 255 & "] , Taille Texte Requette [" & Len(pNom) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pNom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pNom = Left(pNom, 255)
+                If Len(pPrenom) > 255 Then If MsgBox("Depasement Capasiter [Prenom] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 255 & "] , Taille Texte Requette [" & Len(pPrenom) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pPrenom, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pPrenom = Left(pPrenom, 255)
+                If Len(pChampsLongeur50) > 50 Then If MsgBox("Depasement Capasiter [ChampsLongeur50] Tronquer la chaine ?" & vbCrLf & "Taille du champs [" & 50 & "] , Taille Texte Requette [" & Len(pChampsLongeur50) & "]" & vbCrLf & vbCrLf & "Contenu de la variable:" & vbCrLf & vbCrLf & pChampsLongeur50, MsgBoxStyle.OKCancel) = MsgBoxResult.Ok Then pChampsLongeur50 = Left(pChampsLongeur50, 50)
             End If
 
             clBaseDonne.Execute("Update [TBL_TypeDonner] set  [Nom] = '" & RCote(pNom) & "',[Prenom] = '" & RCote(pPrenom) & "',[Ages] = " & RPoint(pAges, False) & ",[DateNaissance] = #" & DateA(pDateNaissance) & "#,[ChampsLongeur50] = '" & RCote(pChampsLongeur50) & "',[ChampsReelDouble] = " & RPoint(pChampsReelDouble, False) & ",[ChampsMemo] = '" & RCote(pChampsMemo) & "',[ChampsOctet] = " & RPoint(pChampsOctet, False) & " Where [ID] = '" & RCote(pID) & "'")
@@ -639,9 +639,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.ID.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ID.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ID.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.ID.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ID.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.ID.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ID.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_ID = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.ID.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -678,9 +678,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.Nom.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Nom.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Nom.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.Nom.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Nom.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.Nom.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Nom.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_Nom = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.Nom.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -717,9 +717,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.Prenom.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Prenom.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Prenom.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.Prenom.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Prenom.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.Prenom.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Prenom.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_Prenom = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.Prenom.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -756,9 +756,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.Ages.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Ages.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Ages.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.Ages.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Ages.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.Ages.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.Ages.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_Ages = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.Ages.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -795,9 +795,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.DateNaissance.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.DateNaissance.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.DateNaissance.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.DateNaissance.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.DateNaissance.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.DateNaissance.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.DateNaissance.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_DateNaissance = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.DateNaissance.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -834,9 +834,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.ChampsLongeur50.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsLongeur50.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsLongeur50.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.ChampsLongeur50.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsLongeur50.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.ChampsLongeur50.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsLongeur50.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_ChampsLongeur50 = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.ChampsLongeur50.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -873,9 +873,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.ChampsReelDouble.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsReelDouble.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsReelDouble.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.ChampsReelDouble.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsReelDouble.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.ChampsReelDouble.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsReelDouble.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_ChampsReelDouble = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.ChampsReelDouble.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -912,9 +912,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.ChampsMemo.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsMemo.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsMemo.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.ChampsMemo.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsMemo.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.ChampsMemo.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsMemo.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_ChampsMemo = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.ChampsMemo.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
@@ -951,9 +951,9 @@ Namespace nsClass
                                     End If
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.Combo
                                     If TBL_TypeDonner.Colonnes.ChampsOctet.Valeurs Is Nothing Then
-                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsOctet.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsOctet.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     Else
-                                        If TBL_TypeDonner.Colonnes.ChampsOctet.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsOctet.Valeurs" & Chr(13) & Chr(10) & "Votre ComboBox sera vide", MsgBoxStyle.Information)
+                                        If TBL_TypeDonner.Colonnes.ChampsOctet.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_TypeDonner.Colonne.ChampsOctet.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
                                     End If
                                     MyDataGrid_Column_ChampsOctet = New nsFunction.classDataGrid_ComboColumn(TBL_TypeDonner.Colonnes.ChampsOctet.Valeurs)
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker

@@ -202,8 +202,8 @@ Public Class ClassBaseDonne
     Public Sub ExecSQL(ByVal pFichierSQL As String)
     Dim lCmd As OleDbCommand
 
-        ' State 0 is ConnectionState.Closed; other states are not reopened here.
-        If BaseDonne.State = 0 Then BaseDonne.Open()
+        ' Other states are not reopened here.
+        If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
 
         lCmd = New System.Data.OleDb.OleDbCommand()
         lCmd.Connection = BaseDonne
@@ -221,8 +221,8 @@ Public Class ClassBaseDonne
     ''' </summary>
     Public Function MathCalcul(ByVal pExpression As String) As Double
     Dim lRS As OleDbDataReader
-        If BaseDonne.State = 0 Then BaseDonne.Open()
-        lRS = Enregistrement("SELECT " & Replace(pExpression, Chr(13) & Chr(10), "") & " FROM TProprieter")
+        If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
+        lRS = Enregistrement("SELECT " & Replace(pExpression, vbCrLf, "") & " FROM TProprieter")
         lRS.Read()
         MathCalcul = CDbl(lRS.Item(0))
         lRS.Close()
@@ -248,7 +248,7 @@ Public Class ClassBaseDonne
     Public Function Execute(ByVal pCommandTexte As String) As Object
     Dim LcmdTemp As OleDbCommand
         Try
-            If BaseDonne.State = 0 Then BaseDonne.Open()
+            If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
             LcmdTemp = New OleDbCommand(pCommandTexte, BaseDonne)
             LcmdTemp.ExecuteNonQuery()
         Catch ex As Exception
@@ -267,7 +267,7 @@ Public Class ClassBaseDonne
     Public Function ExecuteScalar(ByVal pSQL As String) As Object
     Dim gCmdTmp As OleDbCommand
 
-        If BaseDonne.State = 0 Then BaseDonne.Open()
+        If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
         gCmdTmp = New OleDbCommand(pSQL, BaseDonne)
         ExecuteScalar = gCmdTmp.ExecuteScalar()
         gCmdTmp.Dispose()
@@ -279,7 +279,7 @@ Public Class ClassBaseDonne
     ''' </summary>
     Public Function ChercheMaxPlus1(ByVal table As String, ByVal champ As String) As Integer
 
-        If BaseDonne.State = 0 Then BaseDonne.Open()
+        If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
         ChercheMaxPlus1 = ChercheMax(table, champ) + 1
     End Function
 
@@ -292,7 +292,7 @@ Public Class ClassBaseDonne
     Dim RsMax As OleDbDataReader
     Dim Cmd As OleDbCommand
 
-        If BaseDonne.State = 0 Then BaseDonne.Open()
+        If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
 
         req = "Select max(" & champ & ") from " & table
         Cmd = New OleDbCommand(req, BaseDonne)

@@ -608,7 +608,7 @@ Public Class ClassBaseDonnerStructure
                     ' Rows belonging to TBL_TYPEDONNE, compared without regard to case or
                     ' surrounding spaces, are also dumped to the console, with every field padded
                     ' to 20 characters.
-                    If CStr(aStruct_Champs.TABLE_NAME.Trim.ToUpper) = CStr("TBL_TYPEDONNE".Trim.ToUpper) Then
+                    If aStruct_Champs.TABLE_NAME.Trim.ToUpper = "TBL_TYPEDONNE".Trim.ToUpper Then
                         Dim aLig As String = ""
                         aLig = ""
 
@@ -635,22 +635,22 @@ Public Class ClassBaseDonnerStructure
                     ' Fields are read by position: 11 type, 13 and 14 lengths, 8 default, 6
                     ' ordinal, 27 description. A DBNull becomes "0" for numeric fields and "" for
                     ' text fields.
-                    If IsDBNull(aDataRow(11)) = False Then aStruct_Champs.DATA_TYPE = CStr(aDataRow(11)) Else aStruct_Champs.DATA_TYPE = CStr(0)
-                    If IsDBNull(aDataRow(13)) = False Then aStruct_Champs.CHARACTER_MAXIMUM_LENGTH = CStr(aDataRow(13)) Else aStruct_Champs.CHARACTER_MAXIMUM_LENGTH = CStr(0)
-                    If IsDBNull(aDataRow(14)) = False Then aStruct_Champs.CHARACTER_OCTET_LENGTH = CStr(aDataRow(14)) Else aStruct_Champs.CHARACTER_OCTET_LENGTH = CStr(0)
-                    If IsDBNull(aDataRow(8)) = False Then aStruct_Champs.COLUMN_DEFAULT = CStr(aDataRow(8)) Else aStruct_Champs.COLUMN_DEFAULT = CStr("")
-                    If IsDBNull(aDataRow(6)) = False Then aStruct_Champs.ORDINAL_POSITION = CStr(aDataRow(6)) Else aStruct_Champs.ORDINAL_POSITION = CStr(0)
-                    If IsDBNull(aDataRow(27)) = False Then aStruct_Champs.DESCRIPTION = CStr(aDataRow(27)) Else aStruct_Champs.DESCRIPTION = CStr("")
+                    If IsDBNull(aDataRow(11)) = False Then aStruct_Champs.DATA_TYPE = CStr(aDataRow(11)) Else aStruct_Champs.DATA_TYPE = "0"
+                    If IsDBNull(aDataRow(13)) = False Then aStruct_Champs.CHARACTER_MAXIMUM_LENGTH = CStr(aDataRow(13)) Else aStruct_Champs.CHARACTER_MAXIMUM_LENGTH = "0"
+                    If IsDBNull(aDataRow(14)) = False Then aStruct_Champs.CHARACTER_OCTET_LENGTH = CStr(aDataRow(14)) Else aStruct_Champs.CHARACTER_OCTET_LENGTH = "0"
+                    If IsDBNull(aDataRow(8)) = False Then aStruct_Champs.COLUMN_DEFAULT = CStr(aDataRow(8)) Else aStruct_Champs.COLUMN_DEFAULT = ""
+                    If IsDBNull(aDataRow(6)) = False Then aStruct_Champs.ORDINAL_POSITION = CStr(aDataRow(6)) Else aStruct_Champs.ORDINAL_POSITION = "0"
+                    If IsDBNull(aDataRow(27)) = False Then aStruct_Champs.DESCRIPTION = CStr(aDataRow(27)) Else aStruct_Champs.DESCRIPTION = ""
 
                     Try
                         ' The String fields are converted back to Long here because Option Strict
                         ' is Off. If a conversion fails the label is left unset rather than
                         ' stopping the loop.
-                        aStruct_Champs.SQL_TypeLibelle = Me.ACCESS_DataTypeTODataLibelle(CStr(aStruct_Champs.DATA_TYPE), CStr(aStruct_Champs.CHARACTER_MAXIMUM_LENGTH))
+                        aStruct_Champs.SQL_TypeLibelle = Me.ACCESS_DataTypeTODataLibelle(aStruct_Champs.DATA_TYPE, aStruct_Champs.CHARACTER_MAXIMUM_LENGTH)
                     Catch ex As Exception
                     End Try
                     Try
-                        aStruct_Champs.SQL_MaxLen = CStr(aStruct_Champs.CHARACTER_MAXIMUM_LENGTH)
+                        aStruct_Champs.SQL_MaxLen = aStruct_Champs.CHARACTER_MAXIMUM_LENGTH
                     Catch ex As Exception
                     End Try
 
