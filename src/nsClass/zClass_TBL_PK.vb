@@ -175,8 +175,6 @@ Public Class zClass_TBL_PK
         End If
 
 
-        Dim vRetour As String
-
         ' ID is written as a number, and the two texts go inside single quotes through RCote.
         Dim sSQL As String = "Insert Into [TBL_PK]([ID],[Libelle],[Description])" & " Values (" & RPoint(CStr(pID)) & ",'" & RCote(pLibelle) & "','" & RCote(pDescription) & "')"
 
@@ -185,7 +183,6 @@ Public Class zClass_TBL_PK
         If clOptions.MAJ_DernierAjouter Then
             DernierAjouter.zLoad(pID)
         End If
-        Ajouter = vRetour
     End Function
 
     Public Function Modifier(ByVal pID As Long, ByVal pLibelle As String, ByVal pDescription As String) As String

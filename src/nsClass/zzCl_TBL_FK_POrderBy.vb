@@ -57,12 +57,9 @@ Namespace nsClass
 #End Region
 
         Public Sub New()
-            Dim mChamps As eTBL_FK
-            Dim mOrder As Enum_Order
+            Champs = Nothing
 
-            Champs = mChamps
-
-            Order = mOrder
+            Order = Nothing
         End Sub
 
     End Class

@@ -51,8 +51,7 @@ Namespace nsClass
 #End Region
 
         Public Sub New()
-            Dim vrac As eTBL_FK
-            Champs = vrac
+            Champs = Nothing
         End Sub
 
     End Class

@@ -136,12 +136,9 @@ Namespace nsClass
 
         Public Sub New()
 
-            Dim mAndOr As EnumAndOr
-            Dim mSigne As EnumSigne
-            Dim mChamps As eTBL_FK
-            Champs = mChamps
-            Signe = mSigne
-            AndOr = mAndOr
+            Champs = Nothing
+            Signe = Nothing
+            AndOr = Nothing
 
         End Sub
 

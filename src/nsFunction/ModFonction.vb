@@ -40,7 +40,7 @@ Namespace nsFunction
             ' Adds each missing delimiter independently, so an already wrapped name is unchanged.
             ' For MySQL, Nom gives `Nom`, and [Nom also gives [Nom] for Access. Delimiters inside
             ' the name are not escaped.
-            Dim pChaineTemp, pChaineAcc, pIniCrochet, pFinCrochet As String
+            Dim pChaineAcc, pIniCrochet, pFinCrochet As String
             Select Case pTypeBase
                 Case EnumTypeBaseDonne.Const_TypeBaseDonne_Access
                     pIniCrochet = "["
@@ -54,12 +54,10 @@ Namespace nsFunction
             End Select
             pChaineAcc = pChaine
             If Left(pChaine, 1) <> pIniCrochet Then
-                pChaineTemp = pChaineAcc
-                pChaineAcc = pIniCrochet & pChaineTemp
+                pChaineAcc = pIniCrochet & pChaineAcc
             End If
             If Right(pChaine, 1) <> pFinCrochet Then
-                pChaineTemp = pChaineAcc
-                pChaineAcc = pChaineTemp & pFinCrochet
+                pChaineAcc = pChaineAcc & pFinCrochet
             End If
             Return pChaineAcc
         End Function
@@ -211,15 +209,12 @@ zLbLzNz:
         End Function
 
         Public Function STR_SqlCrochet(ByVal pChaine As String) As String
-            Dim pChaineTmp As String
             STR_SqlCrochet = pChaine
             If Left(pChaine, 1) <> "[" Then
-                pChaineTmp = STR_SqlCrochet
-                STR_SqlCrochet = "[" & pChaineTmp
+                STR_SqlCrochet = "[" & STR_SqlCrochet
             End If
             If Right(pChaine, 1) <> "]" Then
-                pChaineTmp = STR_SqlCrochet
-                STR_SqlCrochet = pChaineTmp & "]"
+                STR_SqlCrochet = STR_SqlCrochet & "]"
             End If
         End Function
 
@@ -315,7 +310,7 @@ zLbLzNz:
         Function GENCODE_CommandSQL_UpdateCommande(ByRef pChamps As Collection, ByRef pPrimaryKey As Collection, ByVal pTable As String, ByVal pTypeBase As ModgenBD.EnumTypeBaseDonne) As String
             Dim pFirst As Boolean = True
             Dim pNomPrimaryKey As String
-            Dim pNomChamps, pNomChampsPrimaryKey, pChaineTemp, pSQLCmd As String
+            Dim pNomChamps, pNomChampsPrimaryKey, pSQLCmd As String
             Dim pChamp As String
 
             pFirst = True

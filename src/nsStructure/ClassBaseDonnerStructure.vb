@@ -610,13 +610,11 @@ Public Class ClassBaseDonnerStructure
                     ' to 20 characters.
                     If aStruct_Champs.TABLE_NAME.Trim.ToUpper = "TBL_TYPEDONNE".Trim.ToUpper Then
                         Dim aLig As String = ""
-                        aLig = ""
 
                         ' Null values or values that cannot become a String are written as 20
                         ' blanks so the columns stay aligned.
                         For aCol As Integer = 0 To aDataRow.Table.Columns.Count - 1
                             Dim aTypeDonne As String = ""
-                            aTypeDonne = ""
                             If IsDBNull(aDataRow(aCol)) = False Then
                                 Try
                                     aTypeDonne = CStr(aDataRow(aCol)).PadRight(20) & "| "

@@ -36,7 +36,7 @@ Namespace nsStructure
         ''' </summary>
         Public Function InfoChamps(ByVal pTable As String) As Collection
             Dim lChamps As Collection, lColInfo As New Collection
-            Dim lKey As String, l As Integer
+            Dim l As Integer
             lChamps = Champs(pTable)
             For l = 1 To lChamps.Count
                 lColInfo.Add(InfoChamps(pTable, lChamps(l)))
@@ -824,7 +824,7 @@ Namespace nsStructure
             Dim lCol As New Collection
             Dim lEnumStruct As EnumStructureModification
             Dim lSql As String = ""
-            Dim l, m As Integer
+            Dim m As Integer
             ' The steps run in this order. Drops come first: foreign keys, then the primary keys,
             ' constraints, indexes and columns they can depend on, then tables. Renames and
             ' additions follow. PK_Add runs before FK_Add because a foreign key needs the key it
@@ -902,7 +902,6 @@ Namespace nsStructure
         ''' </summary>
         Private Function Sql_UpdateDataBase_ALL(ByVal pTypeBase As ModgenBD.EnumTypeBaseDonne, ByVal pTypeModification As EnumStructureModification, ByVal pExecute As Boolean) As String
             Dim l As Integer
-            Dim lEnumStruct As EnumStructureModification
             Dim lSql As String, lSqlTemp As String, lStru As Struct_Modification
             For l = 1 To lColModification.Count
                 lStru = lColModification(l)
@@ -1211,7 +1210,6 @@ Namespace nsStructure
                     lStru.StructModifiedType = EnumStructureModification.TableAdd
                     lStruTable = lColTable_Ajouter(l)
                     lStru.Table = lStruTable.TABLE_NAME
-                    lStruTable = lColTable_Ajouter(l)
                     If lStruTable.TABLE_TYPE_ToEnum() = enumTABLE_TYPE.TABLE Then
                         lColModification.Add(lStru)
                     End If
@@ -1228,9 +1226,7 @@ Namespace nsStructure
                     ' non-TABLE types.
                     If Not TablesIgnorer(lStruTable.TABLE_NAME) Then
                         lStru.StructModifiedType = EnumStructureModification.TableDelete
-                        lStruTable = lColtable_Supprimer(l)
                         lStru.Table = lStruTable.TABLE_NAME
-                        lStruTable = lColtable_Supprimer(l)
                         If lStruTable.TABLE_TYPE_ToEnum = enumTABLE_TYPE.TABLE Then
                             lColModification.Add(lStru)
                         End If
@@ -1245,7 +1241,6 @@ Namespace nsStructure
             Dim lTable, lChamps As String
             Dim lStruChamps As Stru_Champs
             Dim lDocInft As Struct_InfoChamps
-            lColChamps = New Collection
             lColChamps = lStructureBD.Liste_Champs(True)
 
             Try
@@ -1258,7 +1253,7 @@ Namespace nsStructure
                         '-- verifie les champs qui existent
                         For m = lChampsTable.Count To 1 Step -1
                             lChamps = lChampsTable(m)
-                            Dim Longeur As Double, [Type] As Long
+                            Dim [Type] As Long
                             For d = lColChamps.Count To 1 Step -1
                                 lStruChamps = lColChamps.Item(d)
                                 ' Table and column are compared with =, with no ToLower or Trim,
@@ -1267,7 +1262,6 @@ Namespace nsStructure
                                     lDocInft = InfoChamps(lTable, lChamps)
                                     [Type] = CLng(lDocInft.TypeDonnerADO)
                                     lStr = lStruChamps.DATA_TYPE
-                                    lDocInft = InfoChamps(lTable, lChamps)
                                     ' The type label is checked first. If the label differs, the
                                     ' entry is ColumnModifiedType and the length is not looked at.
                                     ' Only an identical label leads to the SQL_MaxLen test.
@@ -1280,22 +1274,17 @@ Namespace nsStructure
                                         lStruModif.Table = lTable
                                         lStruModif.Column = lChamps
                                         lStruModif.Type_Old = lStruChamps.SQL_TypeLibelle
-                                        lDocInft = InfoChamps(lTable, lChamps)
                                         lStruModif.Type_New = lDocInft.SQL_TypeLibelle
-                                        lDocInft = InfoChamps(lTable, lChamps)
                                         lStruModif.Len_New = lDocInft.SQL_MaxLen
                                         lColModification.Add(lStruModif)
                                     Else
-                                        lDocInft = InfoChamps(lTable, lChamps)
                                         If lDocInft.SQL_MaxLen <> lStruChamps.SQL_MaxLen Then
                                             Dim lStruModif As Struct_Modification
                                             lStruModif.StructModifiedType = EnumStructureModification.ColumnModifiedLen
                                             lStruModif.Table = lTable
                                             lStruModif.Column = lChamps
                                             lStruModif.Len_Old = lStruChamps.SQL_MaxLen
-                                            lDocInft = InfoChamps(lTable, lChamps)
                                             lStruModif.Len_New = lDocInft.SQL_MaxLen
-                                            lDocInft = InfoChamps(lTable, lChamps)
                                             lStruModif.Type_New = lDocInft.SQL_TypeLibelle
                                             lColModification.Add(lStruModif)
                                         End If
@@ -1309,14 +1298,13 @@ Namespace nsStructure
                                     If CStr([Type]) <> lStr Then
                                         lStr_20 = ""
                                         lStr_20 &= lTable & "." & lChamps
-                                        lStr_20 &= "|" & lStruChamps.DATA_TYPE & "=>" & CType(InfoChamps(lTable, lChamps), Struct_InfoChamps).TypeDonnerADO
+                                        lStr_20 &= "|" & lStruChamps.DATA_TYPE & "=>" & InfoChamps(lTable, lChamps).TypeDonnerADO
                                         lColChamps_ModifierType.Add(lStr_20)
                                     Else
-                                        lDocInft = InfoChamps(lTable, lChamps)
                                         If lDocInft.LongeurMax <> lStruChamps.CHARACTER_MAXIMUM_LENGTH Then
                                             lStr = ""
                                             lStr &= lTable & "." & lChamps & "|"
-                                            lStr &= lStruChamps.CHARACTER_MAXIMUM_LENGTH & "=>" & CType(InfoChamps(lTable, lChamps), Struct_InfoChamps).LongeurMax
+                                            lStr &= lStruChamps.CHARACTER_MAXIMUM_LENGTH & "=>" & InfoChamps(lTable, lChamps).LongeurMax
                                             lColChamps_ModifierLongueur.Add(lStr)
                                         End If
                                     End If
@@ -1337,7 +1325,6 @@ Namespace nsStructure
                             lStruModif.Column = lChampsTable(d)
                             lDocInft = InfoChamps(lTable, lChampsTable(d))
                             lStruModif.Len_New = lDocInft.SQL_MaxLen
-                            lDocInft = InfoChamps(lTable, lChampsTable(d))
                             lStruModif.Type_New = lDocInft.SQL_TypeLibelle
                             lColModification.Add(lStruModif)
 
@@ -1365,7 +1352,6 @@ Namespace nsStructure
                             lTableTrouver = True
                             Dim lTrouverIgnorer As Boolean = False
                             For d = lColTableIgnorer.Count To 1 Step -1
-                                lStruTable = lColtable_Supprimer(m)
                                 If lStruTable.TABLE_NAME = lColTableIgnorer(d) Then
                                     lTrouverIgnorer = True
                                     Exit For
@@ -1394,7 +1380,6 @@ Namespace nsStructure
                         ' structure, so Len_New is 0 and Type_New is Nothing.
                         lDocInft = InfoChamps(lStruChamps.TABLE_NAME, lStruChamps.COLUMN_NAME)
                         lStru.Len_New = lDocInft.SQL_MaxLen
-                        lDocInft = InfoChamps(lStruChamps.TABLE_NAME, lStruChamps.COLUMN_NAME)
                         lStru.Type_New = lDocInft.SQL_TypeLibelle
                         lColModification.Add(lStru)
                     End If
@@ -1426,7 +1411,6 @@ Namespace nsStructure
                             lStru.PK_Column = lStruPK.COLUMN_NAME
                             lColModification.Add(lStru)
                         Else
-                            lDocInft = InfoChamps(lStruPK.TABLE_NAME, lStruPK.COLUMN_NAME)
                             If lDocInft.PK_NAME.Trim.ToLower <> lStruPK.PK_NAME.Trim.ToLower Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lStruPK.COLUMN_NAME
@@ -1469,7 +1453,6 @@ Namespace nsStructure
                             lStru.FK_NAME = lStruFK.FK_NAME
                             lColModification.Add(lStru)
                         Else
-                            lDocInft = InfoChamps(lStruFK.FK_TABLE_NAME, lStruFK.FK_COLUMN_NAME)
                             If lDocInft.FK_NAME.Trim.ToLower <> lStruFK.FK_NAME.Trim.ToLower Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lStruFK.FK_COLUMN_NAME
@@ -1504,7 +1487,6 @@ Namespace nsStructure
                     lStruTable = lColTempo(l)
                     lColChampsTempo = Champs(lStruTable.TABLE_NAME)
                     For d = 1 To lColChampsTempo.Count
-                        lStruTable = lColTempo(l)
                         lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                         ' PK_Add is produced when no database primary key sits on the same table
                         ' and column. Its name comes from the reference PK_NAME.
@@ -1519,21 +1501,15 @@ Namespace nsStructure
                             If Not lIsPK Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lColChampsTempo(d)
-                                lStruTable = lColTempo(l)
                                 lStru.Table = lStruTable.TABLE_NAME
                                 lStru.StructModifiedType = EnumStructureModification.PK_Add
-                                lStruTable = lColTempo(l)
-                                lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                                 lStru.PK_Name = lDocInft.PK_NAME
-                                lStruTable = lColTempo(l)
                                 lStru.PK_Table = lStruTable.TABLE_NAME
                                 lStru.PK_Column = lColChampsTempo(d)
 
                                 lColModification.Add(lStru)
                             End If
                         End If
-                        lStruTable = lColTempo(l)
-                        lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                         ' FK_Add is produced when no database foreign key starts from this table
                         ' and column. The referenced side comes from FK_Table and FK_Champs, and
                         ' PK_Name comes from this column's PK_NAME.
@@ -1548,23 +1524,13 @@ Namespace nsStructure
                             If Not lIsFK Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lColChampsTempo(d)
-                                lStruTable = lColTempo(l)
                                 lStru.Table = lStruTable.TABLE_NAME
                                 lStru.StructModifiedType = EnumStructureModification.FK_Add
-                                lStruTable = lColTempo(l)
-                                lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                                 lStru.PK_Name = lDocInft.PK_NAME
-                                lStruTable = lColTempo(l)
-                                lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                                 lStru.FK_NAME = lDocInft.FK_NAME
-                                lStruTable = lColTempo(l)
                                 lStru.FK_Table = lStruTable.TABLE_NAME
                                 lStru.FK_Column = lColChampsTempo(d)
-                                lStruTable = lColTempo(l)
-                                lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                                 lStru.PK_Table = lDocInft.FK_Table
-                                lStruTable = lColTempo(l)
-                                lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                                 lStru.PK_Column = lDocInft.FK_Champs
                                 lColModification.Add(lStru)
                             End If

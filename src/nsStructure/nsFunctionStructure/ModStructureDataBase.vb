@@ -218,7 +218,6 @@ Module ModStructureDataBase
     Function TABLE_PK_Add(ByVal pTable As String, ByVal pChamps As String, ByVal pTypeBase As ModgenBD.EnumTypeBaseDonne, ByVal pConstrainName As String) As String
         Dim xCollChamps As New Collection
         xCollChamps.Add(pChamps)
-        TABLE_PK_Add = ""
         TABLE_PK_Add = TABLE_PK_Add(pTable, xCollChamps, pTypeBase, pConstrainName)
         xCollChamps = Nothing
     End Function
@@ -233,7 +232,6 @@ Module ModStructureDataBase
             xChamps = xChamps + pColChamps.Item(I)
             If I <> pColChamps.Count Then xChamps = xChamps & "_"
         Next I
-        PrimaryKey_Name = ""
         PrimaryKey_Name = "CONSTRAINT_PK_IN_" & pTable & "_" & xChamps
     End Function
     Private Function PrimaryKey_Name(ByVal pTable As String, ByVal pChamps As String) As String
