@@ -21,22 +21,22 @@ Public Class TBL_FK_DataSet
     ''' </summary>
     Public Function Existe(ByVal pFind As Object, ByVal pChamps As eTBL_FK, ByVal pTrim As Boolean, ByVal pNoCase As Boolean) As Integer
         Dim i As Integer
-        Dim lValuePK As Object
+        Dim lValue As Object
         Dim lValueFind As Object
 
         For i = 0 To Me.Count - 1
             If lDataSet.Tables(0).Rows(i).RowState = DataRowState.Deleted Then Continue For
-            lValuePK = Me.Item(i, pChamps)
+            lValue = Me.Item(i, pChamps)
             lValueFind = pFind
             If pTrim = True Then
-                lValuePK = CStr(lValuePK).Trim
+                lValue = CStr(lValue).Trim
                 lValueFind = CStr(lValueFind).Trim
             End If
             If pNoCase = True Then
-                lValuePK = CStr(lValuePK).ToLower
+                lValue = CStr(lValue).ToLower
                 lValueFind = CStr(lValueFind).ToLower
             End If
-            If lValuePK = lValueFind Then
+            If lValue = lValueFind Then
                 Return i
             End If
         Next
@@ -90,43 +90,43 @@ Public Class TBL_FK_DataSet
                          Optional ByVal pChoix9 As eTBL_FK = eTBL_FK.Aucun, _
                          Optional ByVal pChoix10 As eTBL_FK = eTBL_FK.Aucun)
 
-        Dim a As Integer
-        Dim b As Long
-        Dim r As Long
-        Dim col As New Collection
-        If pChoix1 <> eTBL_FK.Aucun Then col.Add(pChoix1)
-        If pChoix2 <> eTBL_FK.Aucun Then col.Add(pChoix2)
-        If pChoix3 <> eTBL_FK.Aucun Then col.Add(pChoix3)
-        If pChoix4 <> eTBL_FK.Aucun Then col.Add(pChoix4)
-        If pChoix5 <> eTBL_FK.Aucun Then col.Add(pChoix5)
-        If pChoix6 <> eTBL_FK.Aucun Then col.Add(pChoix6)
-        If pChoix7 <> eTBL_FK.Aucun Then col.Add(pChoix7)
-        If pChoix8 <> eTBL_FK.Aucun Then col.Add(pChoix8)
-        If pChoix9 <> eTBL_FK.Aucun Then col.Add(pChoix9)
-        If pChoix10 <> eTBL_FK.Aucun Then col.Add(pChoix10)
+        Dim lRow As Integer
+        Dim lField As Long
+        Dim lColumn As Long
+        Dim lColumns As New Collection
+        If pChoix1 <> eTBL_FK.Aucun Then lColumns.Add(pChoix1)
+        If pChoix2 <> eTBL_FK.Aucun Then lColumns.Add(pChoix2)
+        If pChoix3 <> eTBL_FK.Aucun Then lColumns.Add(pChoix3)
+        If pChoix4 <> eTBL_FK.Aucun Then lColumns.Add(pChoix4)
+        If pChoix5 <> eTBL_FK.Aucun Then lColumns.Add(pChoix5)
+        If pChoix6 <> eTBL_FK.Aucun Then lColumns.Add(pChoix6)
+        If pChoix7 <> eTBL_FK.Aucun Then lColumns.Add(pChoix7)
+        If pChoix8 <> eTBL_FK.Aucun Then lColumns.Add(pChoix8)
+        If pChoix9 <> eTBL_FK.Aucun Then lColumns.Add(pChoix9)
+        If pChoix10 <> eTBL_FK.Aucun Then lColumns.Add(pChoix10)
 
         pListView.Columns.Clear()
         pListView.Items.Clear()
-        If col.Count > 0 Then
+        If lColumns.Count > 0 Then
             ' Collection indexes start at 1.
-            For r = 1 To col.Count
-                pListView.Columns.Add(ModFunction.TBL_FK.EnumToString(col(r)), 100, HorizontalAlignment.Left)
-            Next r
+            For lColumn = 1 To lColumns.Count
+                pListView.Columns.Add(ModFunction.TBL_FK.EnumToString(lColumns(lColumn)), 100, HorizontalAlignment.Left)
+            Next lColumn
         End If
-        For a = 0 To Me.Count - 1
+        For lRow = 0 To Me.Count - 1
             ' A row marked deleted by Remove is not shown.
-            If lDataSet.Tables(0).Rows(a).RowState = DataRowState.Deleted Then Continue For
-            If col.Count > 0 Then
-                pListView.Items.Add(Me.Item(a, col(1)))
+            If lDataSet.Tables(0).Rows(lRow).RowState = DataRowState.Deleted Then Continue For
+            If lColumns.Count > 0 Then
+                pListView.Items.Add(Me.Item(lRow, lColumns(1)))
             End If
-            If col.Count > 1 Then
-                For b = 2 To col.Count
+            If lColumns.Count > 1 Then
+                For lField = 2 To lColumns.Count
                     ' The row's item is the last one added, since the list was cleared and one
                     ' item is added per row shown.
-                    pListView.Items.Item(pListView.Items.Count - 1).SubItems.Add(Me.Item(a, col(b)))
-                Next b
+                    pListView.Items.Item(pListView.Items.Count - 1).SubItems.Add(Me.Item(lRow, lColumns(lField)))
+                Next lField
             End If
-        Next a
+        Next lRow
     End Function
     Public Function Substitut()
         Dim i As Integer

@@ -16,15 +16,15 @@ Public Class TBL_FK_Ligne
 	End Function
 	Public Function zLoad(ByVal pID As Long)
 		' ID is a Long, so the query always holds a plain number.
-		Dim rsTest As System.Data.OleDb.OleDbDataReader = clBaseDonne.Enregistrement("Select * From [TBL_FK] Where ID = " & pID & "")
-		If rsTest.Read() Then
+		Dim lEnr As System.Data.OleDb.OleDbDataReader = clBaseDonne.Enregistrement("Select * From [TBL_FK] Where ID = " & pID & "")
+		If lEnr.Read() Then
 			With Me
 				' Nz and NzNumeric turn database nulls into values that CLng and the String fields
 				' can take.
-				.ID = CLng(NzNumeric(rsTest("ID")))
-				.ID_PK = CLng(NzNumeric(rsTest("ID_PK")))
-				.Libelle = Nz(rsTest("Libelle"))
-				.Description = Nz(rsTest("Description"))
+				.ID = CLng(NzNumeric(lEnr("ID")))
+				.ID_PK = CLng(NzNumeric(lEnr("ID_PK")))
+				.Libelle = Nz(lEnr("Libelle"))
+				.Description = Nz(lEnr("Description"))
 				.clErreur.ID = 0
 				.clErreur.Description = "Chargement Effectué"
 			End With
@@ -34,8 +34,8 @@ Public Class TBL_FK_Ligne
 				.clErreur.Description = "Aucun Enregistrement"
 			End With
 		End If
-		rsTest.Close()
-		rsTest = Nothing
+		lEnr.Close()
+		lEnr = Nothing
 	End Function
 	Public Function zAddNewID()
 		With Me

@@ -24,28 +24,28 @@ Namespace nsClass
         Public Function Existe(ByVal pFind As Object, ByVal pChamps As eTBL_TypeDonner, ByVal pTrim As Boolean, ByVal pNoCase As Boolean) As Integer
             ' Returns the index of the first row whose field matches, or -1 when none does or the
             ' table is empty. Rows marked deleted by Remove are skipped.
-            Dim XX As Integer, lTmp1, lTmp2
+            Dim lIndex As Integer, lValue, lValueFind
 
-            For XX = 0 To Count() - 1
-                If lDataSet.Tables(0).Rows(XX).RowState = DataRowState.Deleted Then Continue For
+            For lIndex = 0 To Count() - 1
+                If lDataSet.Tables(0).Rows(lIndex).RowState = DataRowState.Deleted Then Continue For
                 ' DBNull fields come through the typed getters, so they compare as "" or 0 and
                 ' never as null.
-                lTmp1 = Me(XX, pChamps)
-                lTmp2 = pFind
+                lValue = Me(lIndex, pChamps)
+                lValueFind = pFind
 
                 ' Trimming and lower-casing go through CStr, so numbers and dates are compared as
                 ' their text.
                 If pTrim Then
-                    lTmp1 = CStr(lTmp1).Trim
-                    lTmp2 = CStr(lTmp2).Trim
+                    lValue = CStr(lValue).Trim
+                    lValueFind = CStr(lValueFind).Trim
                 End If
                 If pNoCase Then
-                    lTmp1 = CStr(lTmp1).ToLower
-                    lTmp2 = CStr(lTmp2).ToLower
+                    lValue = CStr(lValue).ToLower
+                    lValueFind = CStr(lValueFind).ToLower
                 End If
 
 
-                If lTmp1 = lTmp2 Then Return XX
+                If lValue = lValueFind Then Return lIndex
             Next
             Return -1
 
@@ -89,7 +89,7 @@ Namespace nsClass
         End Property
 
         Public Function Affiche(ByRef pListView As ListView, ByVal pChoix1 As eTBL_TypeDonner, Optional ByVal pChoix2 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix3 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix4 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix5 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix6 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix7 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix8 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix9 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun, Optional ByVal pChoix10 As eTBL_TypeDonner = eTBL_TypeDonner.Aucun)
-            Dim XX, YY As Integer
+            Dim lIndex, lIndexCol As Integer
 
 
             ' Aucun choices are skipped, so the columns close up in the order given. For example,
@@ -110,21 +110,21 @@ Namespace nsClass
             pListView.Items.Clear()
 
             If lColumns.Count > 0 Then
-                For XX = 1 To lColumns.Count
-                    pListView.Columns.Add(Tables.ModFunction.TBL_TypeDonner.EnumToString(lColumns.Item(XX)), 100, HorizontalAlignment.Left)
+                For lIndex = 1 To lColumns.Count
+                    pListView.Columns.Add(Tables.ModFunction.TBL_TypeDonner.EnumToString(lColumns.Item(lIndex)), 100, HorizontalAlignment.Left)
                 Next
             End If
 
-            For XX = 0 To Count() - 1
+            For lIndex = 0 To Count() - 1
                 ' A row marked deleted by Remove is not shown, so the row's item is the last one
                 ' added. With no columns chosen, no items are added.
-                If lDataSet.Tables(0).Rows(XX).RowState = DataRowState.Deleted Then Continue For
-                If lColumns.Count() > 0 Then pListView.Items.Add(Me(XX, lColumns.Item(1)))
+                If lDataSet.Tables(0).Rows(lIndex).RowState = DataRowState.Deleted Then Continue For
+                If lColumns.Count() > 0 Then pListView.Items.Add(Me(lIndex, lColumns.Item(1)))
                 If lColumns.Count() > 1 Then
                     ' The Collection is 1-based, so the first chosen field is the item text and
                     ' fields 2 and up are subitems.
-                    For YY = 2 To lColumns.Count
-                        pListView.Items(pListView.Items.Count - 1).SubItems.Add(Me(XX, lColumns.Item(YY)))
+                    For lIndexCol = 2 To lColumns.Count
+                        pListView.Items(pListView.Items.Count - 1).SubItems.Add(Me(lIndex, lColumns.Item(lIndexCol)))
                     Next
                 End If
             Next
@@ -132,7 +132,7 @@ Namespace nsClass
 
         Public Function Substitut()
 
-            For XX As Integer = 0 To Count() - 1
+            For lIndex As Integer = 0 To Count() - 1
                 Select Case lDataSet.Tables(0).Rows(0).RowState
                     Case DataRowState.Added
                     Case DataRowState.Deleted

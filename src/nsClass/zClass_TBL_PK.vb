@@ -330,16 +330,16 @@ Public Class zClass_TBL_PK
     'Affiche ListView
     Public Overloads Function Affiche(ByRef pListeView As ListView, ByVal Colonne1 As eTBL_PK, ByVal Colonne2 As eTBL_PK, ByVal Colonne3 As eTBL_PK) As String
         ' vColumn collects the header texts joined with "|", in the same order as the selected
-        ' columns; vColumnID keeps the separator off the first entry. Example: Libelle, Aucun,
+        ' columns; vPremier keeps the separator off the first entry. Example: Libelle, Aucun,
         ' Description with no header text set give "Libelle|Description".
         Dim vColumn As String
-        Dim vColumnID As Boolean = True
+        Dim vPremier As Boolean = True
 
         Dim vSQL As String
         vSQL = vSQL & "Select "
         If Colonne1 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne1), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne1) & ""
             Else
@@ -349,8 +349,8 @@ Public Class zClass_TBL_PK
         End If
 
         If Colonne2 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne2), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne2) & ""
             Else
@@ -360,8 +360,8 @@ Public Class zClass_TBL_PK
         End If
 
         If Colonne3 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne3), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne3) & ""
             Else
@@ -404,19 +404,19 @@ Public Class zClass_TBL_PK
     Public Overloads Function Affiche(ByRef pDataGrid As DataGrid, ByVal Colonne1 As eTBL_PK, ByVal Colonne2 As eTBL_PK, ByVal Colonne3 As eTBL_PK) As String
 
         Dim vColumn As String
-        Dim vColumnID As Boolean = True
+        Dim vPremier As Boolean = True
 
         Dim vSQL As String
         vSQL = vSQL & "Select "
-        ' With AutoAddPKey, [ID] is selected first and vColumnID is cleared. Every chosen column
+        ' With AutoAddPKey, [ID] is selected first and vPremier is cleared. Every chosen column
         ' then gets a leading comma, and the key stays at index 0 for the hiding step.
         If clDataGridOption.AutoAddPKey = True Then
-            vColumnID = False
+            vPremier = False
             vSQL = vSQL & "[ID]"
         End If
         If Colonne1 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne1), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne1) & ""
             Else
@@ -426,8 +426,8 @@ Public Class zClass_TBL_PK
         End If
 
         If Colonne2 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne2), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne2) & ""
             Else
@@ -437,8 +437,8 @@ Public Class zClass_TBL_PK
         End If
 
         If Colonne3 > 0 Then
-            If vColumnID Then
-                vColumnID = False
+            If vPremier Then
+                vPremier = False
                 vSQL = vSQL & RObjectDBEntoure(EnumToString(Colonne3), TypeBase) & ""
                 vColumn = vColumn & EnumToNomAffiche(Colonne3) & ""
             Else
@@ -626,158 +626,151 @@ Public Class zClass_TBL_PK
         ''' AppliqueStyleInAffiche is True.
         ''' </summary>
         Public Shared Function AppliqueStyle(ByRef pDataGrid As DataGrid)
-            Dim vColumnStyle As New DataGridTableStyle(False)
-            Dim vColumn As Integer = 0
+            Dim vTableStyle As New DataGridTableStyle(False)
+            Dim vIndex As Integer = 0
 
-            Dim vClTypeDonneAccess As Object
-            Dim vClTypeDonneText As Object
-            Dim vClTypeDonneDate As Object
+            Dim vColumn_ID As Object
+            Dim vColumn_Libelle As Object
+            Dim vColumn_Description As Object
 
-            Dim vNomColumnTest As String
-            Dim vClStyle As Object
+            Dim vNomColumn As String
 
-            Dim InfoChamps As Struct_InfoChamps
+            Dim vInfoChamps As Struct_InfoChamps
 
             ' Columns are matched by lower-case name, so "ID" and "Id" get the same style. A
             ' column with any other name gets no column style.
-            For vColumn = 0 To lDataTable_DataGrid.lDataTable.Columns.Count - 1
-                vNomColumnTest = lDataTable_DataGrid.lDataTable.Columns(vColumn).ColumnName.ToLower
+            For vIndex = 0 To lDataTable_DataGrid.lDataTable.Columns.Count - 1
+                vNomColumn = lDataTable_DataGrid.lDataTable.Columns(vIndex).ColumnName.ToLower
 
-                Select Case vNomColumnTest
+                Select Case vNomColumn
                     Case "id"
                         Select Case nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Style
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox
-                                vClTypeDonneAccess = New DataGridBoolColumn()
-                                vClTypeDonneAccess.AllowNull = False
-                                InfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "ID")
+                                vColumn_ID = New DataGridBoolColumn()
+                                vColumn_ID.AllowNull = False
+                                vInfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "ID")
                                 ' For a numeric field the check box reads 0 as unchecked and 1 as
                                 ' checked.
-                                If InfoChamps.IsNumeric() Then
-                                    vClTypeDonneAccess.FalseValue = 0
-                                    vClTypeDonneAccess.TrueValue = 1
+                                If vInfoChamps.IsNumeric() Then
+                                    vColumn_ID.FalseValue = 0
+                                    vColumn_ID.TrueValue = 1
                                 End If
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Combo
                                 ' A missing or empty value list only shows an information box. The
                                 ' combo column is still created and stays empty.
                                 If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Valeurs Is Nothing Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.ID.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information) Else If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.ID.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
-                                vClTypeDonneAccess = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Valeurs)
+                                vColumn_ID = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Valeurs)
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
-                                vClTypeDonneAccess = New classDataGrid_TimePickerColumn()
+                                vColumn_ID = New classDataGrid_TimePickerColumn()
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.LinkLabel
-                                vClTypeDonneAccess = New DataGridTextBoxColumn()
+                                vColumn_ID = New DataGridTextBoxColumn()
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Text
-                                vClTypeDonneAccess = New DataGridTextBoxColumn()
+                                vColumn_ID = New DataGridTextBoxColumn()
 
                         End Select
 
-                        vClStyle = vClTypeDonneAccess
-                        vClStyle.MappingName = "ID"
-                        vClStyle.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.ID)
+                        vColumn_ID.MappingName = "ID"
+                        vColumn_ID.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.ID)
                         ' A width of 0 means unset and falls back to 100.
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Width = 0 Then vClStyle.Width = 100 Else vClStyle.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Width
-                        vClStyle.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.ReadOnly
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Width = 0 Then vColumn_ID.Width = 100 Else vColumn_ID.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Width
+                        vColumn_ID.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.ReadOnly
                         ' The column style is held as Object and set late bound.
                         ' DataGridBoolColumn has no Format property, so the check-box case must
                         ' skip this assignment or it fails at run time. The same rule holds for
                         ' the other two columns.
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Format <> "" Then vClStyle.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Format Else vClStyle.Format = ""
-                        vClStyle.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Alignment
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.NullText = "" Then vClStyle.NullText = "" Else vClStyle.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.NullText
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Format <> "" Then vColumn_ID.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Format Else vColumn_ID.Format = ""
+                        vColumn_ID.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.Alignment
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.NullText = "" Then vColumn_ID.NullText = "" Else vColumn_ID.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.ID.NullText
 
-                        vClStyle = Nothing
                         ' The ID style is built in every case but added only when AutoAddPKey is
                         ' False. Otherwise the key column is already hidden through its column
                         ' mapping and needs no visible style.
-                        If AutoAddPKey = False Then vColumnStyle.GridColumnStyles.Add(vClTypeDonneAccess) Else vClTypeDonneAccess.Dispose()
-                        vClTypeDonneAccess = Nothing
+                        If AutoAddPKey = False Then vTableStyle.GridColumnStyles.Add(vColumn_ID) Else vColumn_ID.Dispose()
+                        vColumn_ID = Nothing
 
                     Case "libelle"
                         Select Case nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Style
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox
-                                vClTypeDonneText = New DataGridBoolColumn()
-                                vClTypeDonneText.AllowNull = False
-                                InfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "Libelle")
-                                If InfoChamps.IsNumeric() Then
-                                    vClTypeDonneText.FalseValue = 0
-                                    vClTypeDonneText.TrueValue = 1
+                                vColumn_Libelle = New DataGridBoolColumn()
+                                vColumn_Libelle.AllowNull = False
+                                vInfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "Libelle")
+                                If vInfoChamps.IsNumeric() Then
+                                    vColumn_Libelle.FalseValue = 0
+                                    vColumn_Libelle.TrueValue = 1
                                 End If
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Combo
                                 If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Valeurs Is Nothing Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.Libelle.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information) Else If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.Libelle.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
-                                vClTypeDonneText = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Valeurs)
+                                vColumn_Libelle = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Valeurs)
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
-                                vClTypeDonneText = New classDataGrid_TimePickerColumn()
+                                vColumn_Libelle = New classDataGrid_TimePickerColumn()
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.LinkLabel
-                                vClTypeDonneText = New DataGridTextBoxColumn()
+                                vColumn_Libelle = New DataGridTextBoxColumn()
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Text
-                                vClTypeDonneText = New DataGridTextBoxColumn()
+                                vColumn_Libelle = New DataGridTextBoxColumn()
 
                         End Select
 
-                        vClStyle = vClTypeDonneText
-                        vClStyle.MappingName = "Libelle"
-                        vClStyle.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.Libelle)
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Width = 0 Then vClStyle.Width = 100 Else vClStyle.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Width
-                        vClStyle.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.ReadOnly
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Format <> "" Then vClStyle.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Format Else vClStyle.Format = ""
-                        vClStyle.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Alignment
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.NullText = "" Then vClStyle.NullText = "" Else vClStyle.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.NullText
+                        vColumn_Libelle.MappingName = "Libelle"
+                        vColumn_Libelle.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.Libelle)
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Width = 0 Then vColumn_Libelle.Width = 100 Else vColumn_Libelle.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Width
+                        vColumn_Libelle.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.ReadOnly
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Format <> "" Then vColumn_Libelle.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Format Else vColumn_Libelle.Format = ""
+                        vColumn_Libelle.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.Alignment
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.NullText = "" Then vColumn_Libelle.NullText = "" Else vColumn_Libelle.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Libelle.NullText
 
-                        vClStyle = Nothing
-                        vColumnStyle.GridColumnStyles.Add(vClTypeDonneText)
-                        vClTypeDonneText = Nothing
+                        vTableStyle.GridColumnStyles.Add(vColumn_Libelle)
+                        vColumn_Libelle = Nothing
 
                     Case "description"
                         Select Case nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Style
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox
-                                vClTypeDonneDate = New DataGridBoolColumn()
-                                vClTypeDonneDate.AllowNull = False
-                                InfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "Description")
-                                If InfoChamps.IsNumeric() Then
-                                    vClTypeDonneDate.FalseValue = 0
-                                    vClTypeDonneDate.TrueValue = 1
+                                vColumn_Description = New DataGridBoolColumn()
+                                vColumn_Description.AllowNull = False
+                                vInfoChamps = nsBDStructure.nsStructure.ModStructure.InfoChamps("TBL_PK", "Description")
+                                If vInfoChamps.IsNumeric() Then
+                                    vColumn_Description.FalseValue = 0
+                                    vColumn_Description.TrueValue = 1
                                 End If
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Combo
                                 If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Valeurs Is Nothing Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.Description.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information) Else If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Valeurs.Count = 0 Then MsgBox("Vous n'avez pas specifier de valeurs dans nsCourse.TBL_PK.Colonne.Description.Valeurs" & vbCrLf & "Votre ComboBox sera vide", MsgBoxStyle.Information)
-                                vClTypeDonneDate = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Valeurs)
+                                vColumn_Description = New classDataGrid_ComboColumn(nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Valeurs)
 
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.DateTimePicker
-                                vClTypeDonneDate = New classDataGrid_TimePickerColumn()
+                                vColumn_Description = New classDataGrid_TimePickerColumn()
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.LinkLabel
-                                vClTypeDonneDate = New DataGridTextBoxColumn()
+                                vColumn_Description = New DataGridTextBoxColumn()
                             Case nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.Text
-                                vClTypeDonneDate = New DataGridTextBoxColumn()
+                                vColumn_Description = New DataGridTextBoxColumn()
 
                         End Select
 
-                        vClStyle = vClTypeDonneDate
-                        vClStyle.MappingName = "Description"
-                        vClStyle.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.Description)
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Width = 0 Then vClStyle.Width = 100 Else vClStyle.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Width
-                        vClStyle.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.ReadOnly
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Format <> "" Then vClStyle.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Format Else vClStyle.Format = ""
-                        vClStyle.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Alignment
-                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.NullText = "" Then vClStyle.NullText = "" Else vClStyle.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.NullText
+                        vColumn_Description.MappingName = "Description"
+                        vColumn_Description.HeaderText = nsBDStructure.Tables.ModFunction.TBL_PK.EnumToNomAffiche(eTBL_PK.Description)
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Width = 0 Then vColumn_Description.Width = 100 Else vColumn_Description.Width = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Width
+                        vColumn_Description.ReadOnly = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.ReadOnly
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Style <> nsBDStructure.nsFunction.ModFonction.EnumDataGridStyle.CheckBox Then If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Format <> "" Then vColumn_Description.Format = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Format Else vColumn_Description.Format = ""
+                        vColumn_Description.Alignment = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.Alignment
+                        If nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.NullText = "" Then vColumn_Description.NullText = "" Else vColumn_Description.NullText = nsBDStructure.Tables.ModFunction.TBL_PK.Colonnes.Description.NullText
 
-                        vClStyle = Nothing
-                        vColumnStyle.GridColumnStyles.Add(vClTypeDonneDate)
-                        vClTypeDonneDate = Nothing
+                        vTableStyle.GridColumnStyles.Add(vColumn_Description)
+                        vColumn_Description = Nothing
 
                 End Select
             Next
 
-            vColumnStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
+            vTableStyle.MappingName = lDataTable_DataGrid.lDataTable.TableName
             ' Clearing first leaves exactly one table style, built from the current table, in
             ' place of any style added by an earlier call.
             pDataGrid.TableStyles.Clear()
-            pDataGrid.TableStyles.Add(vColumnStyle)
-            vColumnStyle = Nothing
+            pDataGrid.TableStyles.Add(vTableStyle)
+            vTableStyle = Nothing
 
         End Function
 

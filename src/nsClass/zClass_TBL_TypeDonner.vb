@@ -149,59 +149,59 @@ Namespace nsClass
         End Function
 
         Public Function Update(ByVal pChamps1 As eTBL_TypeDonner, ByVal pValeur1 As Object, ByVal pChamps2 As eTBL_TypeDonner, ByVal pValeur2 As Object, ByVal pChamps3 As eTBL_TypeDonner, ByVal pValeur3 As Object, ByVal pWhere As String) As String
-            Dim vChanp1 As String
-            Dim vChanp2 As String
-            Dim vChanp3 As String
+            Dim vChamp1 As String
+            Dim vChamp2 As String
+            Dim vChamp3 As String
             Dim vFirst As Boolean = True
 
             If pChamps1 <> eTBL_TypeDonner.Aucun Then
                 Select Case EnumToTypeDonne(pChamps1)
-                    Case EnumTypeDonnerSQL.Chaine_Cote : vChanp1 = EnumToString(pChamps1) & " = '" & RCote(CType(pValeur1, String)) & "' "
-                    Case EnumTypeDonnerSQL.Date_Diese : vChanp1 = EnumToString(pChamps1) & " = #" & DateA(CType(pValeur1, Date)) & "# "
-                    Case EnumTypeDonnerSQL.Numeric_Point : vChanp1 = EnumToString(pChamps1) & " = " & RPoint(CType(pValeur1, String), False) & " "
-                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChanp1 = EnumToString(pChamps1) & " = " & RPoint(CType(pValeur1, String), False) & " "
+                    Case EnumTypeDonnerSQL.Chaine_Cote : vChamp1 = EnumToString(pChamps1) & " = '" & RCote(CType(pValeur1, String)) & "' "
+                    Case EnumTypeDonnerSQL.Date_Diese : vChamp1 = EnumToString(pChamps1) & " = #" & DateA(CType(pValeur1, Date)) & "# "
+                    Case EnumTypeDonnerSQL.Numeric_Point : vChamp1 = EnumToString(pChamps1) & " = " & RPoint(CType(pValeur1, String), False) & " "
+                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChamp1 = EnumToString(pChamps1) & " = " & RPoint(CType(pValeur1, String), False) & " "
                 End Select
             End If
             If pChamps2 <> eTBL_TypeDonner.Aucun Then
                 Select Case EnumToTypeDonne(pChamps2)
-                    Case EnumTypeDonnerSQL.Chaine_Cote : vChanp2 = EnumToString(pChamps2) & " = '" & RCote(CType(pValeur2, String)) & "' "
-                    Case EnumTypeDonnerSQL.Date_Diese : vChanp2 = EnumToString(pChamps2) & " = #" & DateA(CType(pValeur2, Date)) & "# "
-                    Case EnumTypeDonnerSQL.Numeric_Point : vChanp2 = EnumToString(pChamps2) & " = " & RPoint(CType(pValeur2, String), False) & " "
-                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChanp2 = EnumToString(pChamps2) & " = " & RPoint(CType(pValeur2, String), False) & " "
+                    Case EnumTypeDonnerSQL.Chaine_Cote : vChamp2 = EnumToString(pChamps2) & " = '" & RCote(CType(pValeur2, String)) & "' "
+                    Case EnumTypeDonnerSQL.Date_Diese : vChamp2 = EnumToString(pChamps2) & " = #" & DateA(CType(pValeur2, Date)) & "# "
+                    Case EnumTypeDonnerSQL.Numeric_Point : vChamp2 = EnumToString(pChamps2) & " = " & RPoint(CType(pValeur2, String), False) & " "
+                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChamp2 = EnumToString(pChamps2) & " = " & RPoint(CType(pValeur2, String), False) & " "
                 End Select
             End If
             If pChamps3 <> eTBL_TypeDonner.Aucun Then
                 Select Case EnumToTypeDonne(pChamps3)
-                    Case EnumTypeDonnerSQL.Chaine_Cote : vChanp3 = EnumToString(pChamps3) & " = '" & RCote(CType(pValeur3, String)) & "' "
-                    Case EnumTypeDonnerSQL.Date_Diese : vChanp3 = EnumToString(pChamps3) & " = #" & DateA(CType(pValeur3, Date)) & "# "
-                    Case EnumTypeDonnerSQL.Numeric_Point : vChanp3 = EnumToString(pChamps3) & " = " & RPoint(CType(pValeur3, String), False) & " "
-                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChanp3 = EnumToString(pChamps3) & " = " & RPoint(CType(pValeur3, String), False) & " "
+                    Case EnumTypeDonnerSQL.Chaine_Cote : vChamp3 = EnumToString(pChamps3) & " = '" & RCote(CType(pValeur3, String)) & "' "
+                    Case EnumTypeDonnerSQL.Date_Diese : vChamp3 = EnumToString(pChamps3) & " = #" & DateA(CType(pValeur3, Date)) & "# "
+                    Case EnumTypeDonnerSQL.Numeric_Point : vChamp3 = EnumToString(pChamps3) & " = " & RPoint(CType(pValeur3, String), False) & " "
+                    Case EnumTypeDonnerSQL.Numeric_SansPoint : vChamp3 = EnumToString(pChamps3) & " = " & RPoint(CType(pValeur3, String), False) & " "
                 End Select
             End If
 
             Dim strSql As String = "Update [TBL_TypeDonner] set "
             If pChamps1 <> eTBL_TypeDonner.Aucun Then
                 If vFirst Then
-                    strSql &= vChanp1
+                    strSql &= vChamp1
                     vFirst = False
                 Else
-                    strSql &= "," & vChanp1
+                    strSql &= "," & vChamp1
                 End If
             End If
             If pChamps2 <> eTBL_TypeDonner.Aucun Then
                 If vFirst Then
-                    strSql &= vChanp2
+                    strSql &= vChamp2
                     vFirst = False
                 Else
-                    strSql &= "," & vChanp2
+                    strSql &= "," & vChamp2
                 End If
             End If
             If pChamps3 <> eTBL_TypeDonner.Aucun Then
                 If vFirst Then
-                    strSql &= vChanp3
+                    strSql &= vChamp3
                     vFirst = False
                 Else
-                    strSql &= "," & vChanp3
+                    strSql &= "," & vChamp3
                 End If
             End If
 
@@ -611,7 +611,7 @@ Namespace nsClass
             Public Shared Function AppliqueStyle(ByRef pDataGrid As System.Windows.Forms.DataGrid)
                 Dim MyDataGrid_TableStyle As New System.Windows.Forms.DataGridTableStyle(False)
                 Dim i As Integer
-                Dim pColumnName As String
+                Dim lColumnName As String
                 Dim MyDataGrid_Column_ID As Object
                 Dim MyDataGrid_Column_Nom As Object
                 Dim MyDataGrid_Column_Prenom As Object
@@ -624,9 +624,9 @@ Namespace nsClass
                 Dim lInfoChamps As nsStructure.ModStructure.Struct_InfoChamps
 
                 For i = 0 To lDataTable_DataGrid.lDataTable.Columns.Count - 1
-                    pColumnName = lDataTable_DataGrid.lDataTable.Columns(i).ColumnName.ToLower
+                    lColumnName = lDataTable_DataGrid.lDataTable.Columns(i).ColumnName.ToLower
 
-                    Select Case pColumnName
+                    Select Case lColumnName
                         Case "id"
                             Select Case TBL_TypeDonner.Colonnes.ID.Style
                                 Case Is = nsFunction.ModFonction.EnumDataGridStyle.CheckBox
@@ -1146,19 +1146,19 @@ Namespace nsClass
 
         Public Function AfficheID(ByRef pCombo As System.Windows.Forms.ComboBox, ByVal pChamps As eTBL_TypeDonner, ByVal pPKEY As eTBL_TypeDonner) As System.Data.DataTable
             Dim strChampsName As String = RObjectDBEntoure(EnumToString(pChamps), ModgenBD.TypeBase)
-            Dim strTableName As String = RObjectDBEntoure(EnumToString(pPKEY), ModgenBD.TypeBase)
+            Dim strPKeyName As String = RObjectDBEntoure(EnumToString(pPKEY), ModgenBD.TypeBase)
             Dim strSql As String
             Dim lDataTable As Struct_BD_DataTable
 
             If pChamps > 0 Then
-                strSql &= "Select " & strTableName & "," & strChampsName & " From [TBL_TypeDonner]"
+                strSql &= "Select " & strPKeyName & "," & strChampsName & " From [TBL_TypeDonner]"
 
                 If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
                 If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
                 lDataTable.Enregistrement(ModgenBD.clBaseDonne.BaseDonne, strSql, True, True, True)
 
                 pCombo.DisplayMember = RObjectDBEntoureNO(strChampsName, ModgenBD.TypeBase)
-                pCombo.ValueMember = RObjectDBEntoureNO(strTableName, ModgenBD.TypeBase)
+                pCombo.ValueMember = RObjectDBEntoureNO(strPKeyName, ModgenBD.TypeBase)
                 Dim myDataTable As DataTable = lDataTable.lDataTable
                 lDataTable.Destruct()
                 pCombo.DataSource = myDataTable
@@ -1171,19 +1171,19 @@ Namespace nsClass
         Public Function AfficheID(ByRef pCombo As System.Windows.Forms.ComboBox, ByVal pChamps As String, ByVal pPKEY As eTBL_TypeDonner) As System.Data.DataTable
             Dim strChampsName As String = "ChampsConcatener_ComboBox"
             Dim strChampsNameSelect As String = pChamps & " as " & strChampsName
-            Dim strTableName As String = RObjectDBEntoure(EnumToString(pPKEY), ModgenBD.TypeBase)
+            Dim strPKeyName As String = RObjectDBEntoure(EnumToString(pPKEY), ModgenBD.TypeBase)
             Dim strSql As String
             Dim lDataTable As Struct_BD_DataTable
 
             If pChamps <> "" Then
-                strSql &= "Select " & strTableName & "," & strChampsNameSelect & " From [TBL_TypeDonner]"
+                strSql &= "Select " & strPKeyName & "," & strChampsNameSelect & " From [TBL_TypeDonner]"
 
                 If clWhere.Activer And clWhere.count > 0 Then strSql &= " " & clWhere.Sql()
                 If clOrderBy.Activer And clOrderBy.count > 0 Then strSql &= "  " & clOrderBy.Sql()
                 lDataTable.Enregistrement(ModgenBD.clBaseDonne.BaseDonne, strSql, False, False, False)
 
                 pCombo.DisplayMember = strChampsName
-                pCombo.ValueMember = RObjectDBEntoureNO(strTableName, ModgenBD.TypeBase)
+                pCombo.ValueMember = RObjectDBEntoureNO(strPKeyName, ModgenBD.TypeBase)
                 Dim myDataTable As DataTable = lDataTable.lDataTable
                 lDataTable.Destruct()
                 pCombo.DataSource = myDataTable

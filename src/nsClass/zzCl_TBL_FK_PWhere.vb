@@ -28,8 +28,8 @@ Namespace nsClass
             Dim mChamps
 
             mChamps = TBL_FK.EnumToString(Champs)
-            Dim pTypeDonnerSQL As ModgenBD.EnumTypeDonnerSQL = nsStructure.ModStructure.InfoChamps("TBL_FK", mChamps).TypeDonnerSQL
-            Select Case pTypeDonnerSQL
+            Dim mTypeDonnerSQL As ModgenBD.EnumTypeDonnerSQL = nsStructure.ModStructure.InfoChamps("TBL_FK", mChamps).TypeDonnerSQL
+            Select Case mTypeDonnerSQL
                 Case ModgenBD.EnumTypeDonnerSQL.Chaine_Cote
                     Sql = Sql & mChamps & ModgenBD.EnumSigneToString(Signe, "" & Valeur & "")
                 Case ModgenBD.EnumTypeDonnerSQL.Date_Diese

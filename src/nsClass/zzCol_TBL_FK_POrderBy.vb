@@ -30,20 +30,20 @@ Namespace nsClass
 
         Public Function Sql() As String
             Dim i As Short
-            Dim pSql As String
+            Dim lSql As String
             For i = 1 To Count()
                 If i = 1 Then
-                    pSql = pSql & Item(i).Sql
+                    lSql = lSql & Item(i).Sql
                 Else
-                    pSql = pSql & "," & Item(i).Sql
+                    lSql = lSql & "," & Item(i).Sql
                 End If
 
             Next
 
-            If pSql = "" Then
+            If lSql = "" Then
                 Sql = ""
             Else
-                Sql = " Order By  " & pSql
+                Sql = " Order By  " & lSql
             End If
 
         End Function

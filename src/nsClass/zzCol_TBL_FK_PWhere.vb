@@ -74,25 +74,25 @@ Namespace nsClass
             End If
 
             Dim Texte As String
-            Dim pSql As String
+            Dim lSql As String
             Dim i As Short
             For i = 1 To Count()
-                pSql = pSql & Item(i).Sql
+                lSql = lSql & Item(i).Sql
             Next
             If Count() > 0 Then Item(Count()).AndOr = lAndOr
 
             'Vérifie si le mvarWhereSupp est vide
-            If pSql = "" And mvarWhereSupp = "" Then
+            If lSql = "" And mvarWhereSupp = "" Then
                 Texte = ""
-            ElseIf pSql = "" _
+            ElseIf lSql = "" _
             Then
                 Texte = " Where " & mvarWhereSupp
             ElseIf mvarWhereSupp = "" _
             Then
-                Texte = " Where " & pSql
-            ElseIf mvarWhereSupp <> "" And pSql <> "" _
+                Texte = " Where " & lSql
+            ElseIf mvarWhereSupp <> "" And lSql <> "" _
             Then
-                Texte = " Where " & pSql & " and " & mvarWhereSupp
+                Texte = " Where " & lSql & " and " & mvarWhereSupp
             Else : Texte = ""
             End If
 

@@ -259,25 +259,25 @@ zLbLzNz:
             Dim pChampsNom As New Collection
             Dim pPrimaryKey As New Collection
             Dim pSQL As String
-            Dim ptmpSTR As String
+            Dim pNomColonne As String
 
             ' Key columns are matched by trimmed, case-insensitive name and left out of SET.
-            For Each ClType As DataColumn In pDataTable.PrimaryKey()
-                pPrimaryKey.Add(ClType.ColumnName)
+            For Each pColonne As DataColumn In pDataTable.PrimaryKey()
+                pPrimaryKey.Add(pColonne.ColumnName)
             Next
             For pCpt As Integer = 0 To pDataTable.Columns.Count - 1
-                ptmpSTR = pDataTable.Columns(pCpt).ColumnName
+                pNomColonne = pDataTable.Columns(pCpt).ColumnName
                 Dim pNoAdd As Boolean
-                Dim pCpt2 As String
+                Dim pNomClef As String
                 pNoAdd = False
-                For Each pCpt2 In pPrimaryKey
-                    If pCpt2.Trim.ToUpper = ptmpSTR.Trim.ToUpper Then
+                For Each pNomClef In pPrimaryKey
+                    If pNomClef.Trim.ToUpper = pNomColonne.Trim.ToUpper Then
                         pNoAdd = True
                         Exit For
                     End If
                 Next
                 If pNoAdd = False Then
-                    pChampsNom.Add(ptmpSTR)
+                    pChampsNom.Add(pNomColonne)
                 End If
             Next
             pSQL = GENCODE_CommandSQL_UpdateCommande(pChampsNom, pPrimaryKey, pDataTable.TableName, pTypeBase)

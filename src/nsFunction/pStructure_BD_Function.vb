@@ -265,13 +265,13 @@ Public Class ClassBaseDonne
     ''' value is null.
     ''' </summary>
     Public Function ExecuteScalar(ByVal pSQL As String) As Object
-    Dim gCmdTmp As OleDbCommand
+    Dim lCmdTmp As OleDbCommand
 
         If BaseDonne.State = ConnectionState.Closed Then BaseDonne.Open()
-        gCmdTmp = New OleDbCommand(pSQL, BaseDonne)
-        ExecuteScalar = gCmdTmp.ExecuteScalar()
-        gCmdTmp.Dispose()
-        gCmdTmp = Nothing
+        lCmdTmp = New OleDbCommand(pSQL, BaseDonne)
+        ExecuteScalar = lCmdTmp.ExecuteScalar()
+        lCmdTmp.Dispose()
+        lCmdTmp = Nothing
     End Function
 
     ''' <summary>

@@ -1240,7 +1240,7 @@ Namespace nsStructure
             Dim lChampsTable As Collection
             Dim lTable, lChamps As String
             Dim lStruChamps As Stru_Champs
-            Dim lDocInft As Struct_InfoChamps
+            Dim lInfoChamps As Struct_InfoChamps
             lColChamps = lStructureBD.Liste_Champs(True)
 
             Try
@@ -1259,8 +1259,8 @@ Namespace nsStructure
                                 ' Table and column are compared with =, with no ToLower or Trim,
                                 ' unlike the index comparison.
                                 If lStruChamps.TABLE_NAME = lTable And lStruChamps.COLUMN_NAME = lChamps Then
-                                    lDocInft = InfoChamps(lTable, lChamps)
-                                    [Type] = CLng(lDocInft.TypeDonnerADO)
+                                    lInfoChamps = InfoChamps(lTable, lChamps)
+                                    [Type] = CLng(lInfoChamps.TypeDonnerADO)
                                     lStr = lStruChamps.DATA_TYPE
                                     ' The type label is checked first. If the label differs, the
                                     ' entry is ColumnModifiedType and the length is not looked at.
@@ -1268,24 +1268,24 @@ Namespace nsStructure
                                     ' Example: Texte 100 in the database where Texte 50 is
                                     ' expected gives ColumnModifiedLen with Len_Old 100 and
                                     ' Len_New 50.
-                                    If lDocInft.SQL_TypeLibelle <> lStruChamps.SQL_TypeLibelle Then
+                                    If lInfoChamps.SQL_TypeLibelle <> lStruChamps.SQL_TypeLibelle Then
                                         Dim lStruModif As Struct_Modification
                                         lStruModif.StructModifiedType = EnumStructureModification.ColumnModifiedType
                                         lStruModif.Table = lTable
                                         lStruModif.Column = lChamps
                                         lStruModif.Type_Old = lStruChamps.SQL_TypeLibelle
-                                        lStruModif.Type_New = lDocInft.SQL_TypeLibelle
-                                        lStruModif.Len_New = lDocInft.SQL_MaxLen
+                                        lStruModif.Type_New = lInfoChamps.SQL_TypeLibelle
+                                        lStruModif.Len_New = lInfoChamps.SQL_MaxLen
                                         lColModification.Add(lStruModif)
                                     Else
-                                        If lDocInft.SQL_MaxLen <> lStruChamps.SQL_MaxLen Then
+                                        If lInfoChamps.SQL_MaxLen <> lStruChamps.SQL_MaxLen Then
                                             Dim lStruModif As Struct_Modification
                                             lStruModif.StructModifiedType = EnumStructureModification.ColumnModifiedLen
                                             lStruModif.Table = lTable
                                             lStruModif.Column = lChamps
                                             lStruModif.Len_Old = lStruChamps.SQL_MaxLen
-                                            lStruModif.Len_New = lDocInft.SQL_MaxLen
-                                            lStruModif.Type_New = lDocInft.SQL_TypeLibelle
+                                            lStruModif.Len_New = lInfoChamps.SQL_MaxLen
+                                            lStruModif.Type_New = lInfoChamps.SQL_TypeLibelle
                                             lColModification.Add(lStruModif)
                                         End If
                                     End If
@@ -1301,7 +1301,7 @@ Namespace nsStructure
                                         lStr_20 &= "|" & lStruChamps.DATA_TYPE & "=>" & InfoChamps(lTable, lChamps).TypeDonnerADO
                                         lColChamps_ModifierType.Add(lStr_20)
                                     Else
-                                        If lDocInft.LongeurMax <> lStruChamps.CHARACTER_MAXIMUM_LENGTH Then
+                                        If lInfoChamps.LongeurMax <> lStruChamps.CHARACTER_MAXIMUM_LENGTH Then
                                             lStr = ""
                                             lStr &= lTable & "." & lChamps & "|"
                                             lStr &= lStruChamps.CHARACTER_MAXIMUM_LENGTH & "=>" & InfoChamps(lTable, lChamps).LongeurMax
@@ -1323,9 +1323,9 @@ Namespace nsStructure
                             lStruModif.StructModifiedType = EnumStructureModification.ColumnAdd
                             lStruModif.Table = lTable
                             lStruModif.Column = lChampsTable(d)
-                            lDocInft = InfoChamps(lTable, lChampsTable(d))
-                            lStruModif.Len_New = lDocInft.SQL_MaxLen
-                            lStruModif.Type_New = lDocInft.SQL_TypeLibelle
+                            lInfoChamps = InfoChamps(lTable, lChampsTable(d))
+                            lStruModif.Len_New = lInfoChamps.SQL_MaxLen
+                            lStruModif.Type_New = lInfoChamps.SQL_TypeLibelle
                             lColModification.Add(lStruModif)
 
                         Next
@@ -1378,9 +1378,9 @@ Namespace nsStructure
                         lStru.Column = lStruChamps.COLUMN_NAME
                         ' For a column absent from the reference, InfoChamps returns the default
                         ' structure, so Len_New is 0 and Type_New is Nothing.
-                        lDocInft = InfoChamps(lStruChamps.TABLE_NAME, lStruChamps.COLUMN_NAME)
-                        lStru.Len_New = lDocInft.SQL_MaxLen
-                        lStru.Type_New = lDocInft.SQL_TypeLibelle
+                        lInfoChamps = InfoChamps(lStruChamps.TABLE_NAME, lStruChamps.COLUMN_NAME)
+                        lStru.Len_New = lInfoChamps.SQL_MaxLen
+                        lStru.Type_New = lInfoChamps.SQL_TypeLibelle
                         lColModification.Add(lStru)
                     End If
                 Next
@@ -1400,8 +1400,8 @@ Namespace nsStructure
                     ' becomes PK_ModifiedName. PK_NAME is read only when IsPK is True, and every
                     ' reference column with IsPK True sets it.
                     If Not TablesIgnorer(lStruPK.TABLE_NAME) Then
-                        lDocInft = InfoChamps(lStruPK.TABLE_NAME, lStruPK.COLUMN_NAME)
-                        If Not lDocInft.IsPK Then
+                        lInfoChamps = InfoChamps(lStruPK.TABLE_NAME, lStruPK.COLUMN_NAME)
+                        If Not lInfoChamps.IsPK Then
                             Dim lStru As Struct_Modification
                             lStru.Column = lStruPK.COLUMN_NAME
                             lStru.Table = lStruPK.TABLE_NAME
@@ -1411,7 +1411,7 @@ Namespace nsStructure
                             lStru.PK_Column = lStruPK.COLUMN_NAME
                             lColModification.Add(lStru)
                         Else
-                            If lDocInft.PK_NAME.Trim.ToLower <> lStruPK.PK_NAME.Trim.ToLower Then
+                            If lInfoChamps.PK_NAME.Trim.ToLower <> lStruPK.PK_NAME.Trim.ToLower Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lStruPK.COLUMN_NAME
                                 lStru.Table = lStruPK.TABLE_NAME
@@ -1439,8 +1439,8 @@ Namespace nsStructure
                     ' column. The entry is FK_Delete when the reference column is not IsFK, and
                     ' FK_ModifiedName when FK_NAME differs beyond case and spaces.
                     If Not TablesIgnorer(lStruFK.FK_TABLE_NAME) Then
-                        lDocInft = InfoChamps(lStruFK.FK_TABLE_NAME, lStruFK.FK_COLUMN_NAME)
-                        If Not lDocInft.IsFK Then
+                        lInfoChamps = InfoChamps(lStruFK.FK_TABLE_NAME, lStruFK.FK_COLUMN_NAME)
+                        If Not lInfoChamps.IsFK Then
                             Dim lStru As Struct_Modification
                             lStru.Column = lStruFK.FK_COLUMN_NAME
                             lStru.Table = lStruFK.FK_TABLE_NAME
@@ -1453,7 +1453,7 @@ Namespace nsStructure
                             lStru.FK_NAME = lStruFK.FK_NAME
                             lColModification.Add(lStru)
                         Else
-                            If lDocInft.FK_NAME.Trim.ToLower <> lStruFK.FK_NAME.Trim.ToLower Then
+                            If lInfoChamps.FK_NAME.Trim.ToLower <> lStruFK.FK_NAME.Trim.ToLower Then
                                 Dim lStru As Struct_Modification
                                 lStru.Column = lStruFK.FK_COLUMN_NAME
                                 lStru.Table = lStruFK.FK_TABLE_NAME
@@ -1487,10 +1487,10 @@ Namespace nsStructure
                     lStruTable = lColTempo(l)
                     lColChampsTempo = Champs(lStruTable.TABLE_NAME)
                     For d = 1 To lColChampsTempo.Count
-                        lDocInft = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
+                        lInfoChamps = InfoChamps(lStruTable.TABLE_NAME, lColChampsTempo(d))
                         ' PK_Add is produced when no database primary key sits on the same table
                         ' and column. Its name comes from the reference PK_NAME.
-                        If lDocInft.IsPK Then
+                        If lInfoChamps.IsPK Then
                             lIsPK = False
                             For Each lStruPK As Struct_PrimaryKey In lColPK 'Champ de type Primary Key
                                 If lStruPK.TABLE_NAME = CType(lColTempo(l), Struct_Table).TABLE_NAME And lStruPK.COLUMN_NAME = lColChampsTempo(d) Then
@@ -1503,7 +1503,7 @@ Namespace nsStructure
                                 lStru.Column = lColChampsTempo(d)
                                 lStru.Table = lStruTable.TABLE_NAME
                                 lStru.StructModifiedType = EnumStructureModification.PK_Add
-                                lStru.PK_Name = lDocInft.PK_NAME
+                                lStru.PK_Name = lInfoChamps.PK_NAME
                                 lStru.PK_Table = lStruTable.TABLE_NAME
                                 lStru.PK_Column = lColChampsTempo(d)
 
@@ -1513,7 +1513,7 @@ Namespace nsStructure
                         ' FK_Add is produced when no database foreign key starts from this table
                         ' and column. The referenced side comes from FK_Table and FK_Champs, and
                         ' PK_Name comes from this column's PK_NAME.
-                        If lDocInft.IsFK Then
+                        If lInfoChamps.IsFK Then
                             lIsFK = False
                             For Each lStruFK As Struct_ForeignKey In lColFK 'Champ de type Clef Etrangere
                                 If lStruFK.FK_TABLE_NAME = CType(lColTempo(l), Struct_Table).TABLE_NAME And lStruFK.FK_COLUMN_NAME = lColChampsTempo(d) Then
@@ -1526,12 +1526,12 @@ Namespace nsStructure
                                 lStru.Column = lColChampsTempo(d)
                                 lStru.Table = lStruTable.TABLE_NAME
                                 lStru.StructModifiedType = EnumStructureModification.FK_Add
-                                lStru.PK_Name = lDocInft.PK_NAME
-                                lStru.FK_NAME = lDocInft.FK_NAME
+                                lStru.PK_Name = lInfoChamps.PK_NAME
+                                lStru.FK_NAME = lInfoChamps.FK_NAME
                                 lStru.FK_Table = lStruTable.TABLE_NAME
                                 lStru.FK_Column = lColChampsTempo(d)
-                                lStru.PK_Table = lDocInft.FK_Table
-                                lStru.PK_Column = lDocInft.FK_Champs
+                                lStru.PK_Table = lInfoChamps.FK_Table
+                                lStru.PK_Column = lInfoChamps.FK_Champs
                                 lColModification.Add(lStru)
                             End If
                         End If
