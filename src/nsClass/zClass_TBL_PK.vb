@@ -375,7 +375,7 @@ Public Class zClass_TBL_PK
 
         If clOrderBy.Activer = True And clOrderBy.Count() > 0 Then vSQL = vSQL & "  " & clOrderBy.Sql()
 
-        clBaseDonne.Affiche(vSQL, pListeView, True, (vColumn))
+        clBaseDonne.Affiche(vSQL, pListeView, True, vColumn)
 
         Affiche = vSQL
 

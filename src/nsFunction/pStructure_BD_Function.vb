@@ -495,7 +495,7 @@ L0:
         lRS = Enregistrement(pSql)
 
         Do While lRS.Read
-            pCombo.Items.Add(Nz((lRS.GetValue(0))))
+            pCombo.Items.Add(Nz(lRS.GetValue(0)))
             Try
                 lhash.Add(lRS.GetValue(0), lRS.GetValue(1))
                 If Not pIdSelect Is Nothing Then

@@ -702,17 +702,17 @@ Public Class ClassBaseDonnerStructure
                 pMaxLen = 0
             ElseIf oBD_DataTable.lDataTable.Rows.Count = 1 Then
                 Try
-                    pXType_Name = CStr((oBD_DataTable.lDataTable.Rows(0).Item(0)))
+                    pXType_Name = CStr(oBD_DataTable.lDataTable.Rows(0).Item(0))
                 Catch ex As Exception
                     pXType_Name = ""
                 End Try
                 Try
-                    pXType_Numero = CStr((oBD_DataTable.lDataTable.Rows(0).Item(1)))
+                    pXType_Numero = CStr(oBD_DataTable.lDataTable.Rows(0).Item(1))
                 Catch ex As Exception
                     pXType_Numero = ""
                 End Try
                 Try
-                    pMaxLen = CLng((oBD_DataTable.lDataTable.Rows(0).Item(2)))
+                    pMaxLen = CLng(oBD_DataTable.lDataTable.Rows(0).Item(2))
                 Catch ex As Exception
                     pMaxLen = 0
                 End Try
