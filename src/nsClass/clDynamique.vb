@@ -417,7 +417,7 @@ Public Class zzCol_TBL_TypeDonner_POrderBy
         If mSql = "" Then
             Sql = ""
         Else
-            Sql = " Order By " & " " & mSql
+            Sql = " Order By  " & mSql
         End If
 
     End Function
